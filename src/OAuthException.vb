@@ -1,0 +1,8 @@
+Public Class OAuthException
+    Inherits Exception
+
+    Public Sub New(ByVal message As [String])
+        MyBase.New(message)
+    End Sub
+
+End Class
