@@ -112,7 +112,7 @@ Public Class AffirmatronDataSource
 
     Public Overrides Sub Update()
 
-        If Me.Status = vMixDataSourceStatus.OK Then
+        If Me.Status = calneRelDataSourceStatus.OK Then
 
 
             'just try to get a random Affirmatron entry OFTEN

@@ -100,7 +100,7 @@ Public Class IRCDataSource
 
         Catch ex As Exception
             ' Any failure leaves the status at Connect_Error and rethrows to the caller.
-            SetStatus(vMixDataSourceStatus.Connect_Error)
+            SetStatus(calneRelDataSourceStatus.Connect_Error)
             Throw
         End Try
     End Sub
@@ -120,7 +120,7 @@ Public Class IRCDataSource
         ' has passed since the socket opened.
         If Not m_Joined AndAlso m_ConnectionTimer IsNot Nothing Then
             If m_ConnectionTimer.ElapsedMilliseconds > JOIN_TIMEOUT Then
-                SetStatus(vMixDataSourceStatus.Update_Error)
+                SetStatus(calneRelDataSourceStatus.Update_Error)
                 Throw New vMixException("Timeout joining IRC channel: " & m_Channel)
             End If
         End If
@@ -220,7 +220,7 @@ Public Class IRCDataSource
             End Using
         Catch ex As Exception
             vMixMain.WriteError(ex, "IRC")
-            SetStatus(vMixDataSourceStatus.Not_Connected)
+            SetStatus(calneRelDataSourceStatus.Not_Connected)
         End Try
 
     End Sub
@@ -274,7 +274,7 @@ Public Class IRCDataSource
     End Function
 
     Protected Overrides Sub _DisposeManaged()
-        SetStatus(vMixDataSourceStatus.Not_Connected)
+        SetStatus(calneRelDataSourceStatus.Not_Connected)
         If m_Connection IsNot Nothing Then
             Try
                 ' The connection is closed before the join wait, so a blocked ReadLine returns or

@@ -24,7 +24,7 @@ Public Class DataSourceWidget
     Private Sub m_DataSource_StatusChanged(sender As Object, e As EventArgs) Handles m_DataSource.StatusChanged
         BeginInvoke(Sub()
                         ' Any status other than OK shows the red, disconnected styling.
-                        If m_DataSource.Status = vMixDataSourceStatus.OK Then _Connected() Else _Disconnected()
+                        If m_DataSource.Status = calneRelDataSourceStatus.OK Then _Connected() Else _Disconnected()
                         lblStatus.Text = m_DataSource.Count
                     End Sub)
     End Sub

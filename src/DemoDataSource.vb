@@ -1,12 +1,12 @@
 Public Class DemoDataSource
-    Inherits calneRelDataSource
+    Inherits vMixDataSource
 
     Dim m_Index As Integer = 0
 
     Private Sub _AddRow()
         ' Incremented first, so the first row is named Name1.
         m_Index += 1
-        Dim row As New calneRelDataRow(Me, Guid.NewGuid().ToString())
+        Dim row As New vMixDataRow(Me, Guid.NewGuid().ToString())
         row.Item("FromName") = "Name" & m_Index
         row.Item("FromPhoto") = "https://media.demo.example/social/demo/profile.png"
         row.Item("Message") = "Lorem ipsum dolor sit amet, consectetur adipiscing elit. Phasellus tempor urna at eros laoreet scelerisque. "

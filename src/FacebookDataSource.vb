@@ -7,7 +7,7 @@ Imports System.Xml
 
 Public Class FacebookDataSource
 
-    Inherits calneRelDataSource
+    Inherits vMixDataSource
     Public Const API_VERSION As String = "v15.0"
     Private m_Token As String = ""
     Private m_ObjectID As String = ""
@@ -206,13 +206,13 @@ Public Class FacebookDataSource
 
     Public Overrides Sub Connect()
         If String.IsNullOrEmpty(m_Token) Then
-            Throw New calneRelException("Facebook Login has not been configured, click the Facebook Icon to begin")
+            Throw New vMixException("Facebook Login has not been configured, click the Facebook Icon to begin")
         End If
 
         ' Both the post ID and its page ID are needed, because the page token is looked up by page
         ' ID.
         If String.IsNullOrEmpty(m_ObjectID) Or String.IsNullOrEmpty(m_ObjectPageID) Then
-            Throw New calneRelException("Facebook has not been configured")
+            Throw New vMixException("Facebook has not been configured")
         End If
         ' Both paths use page tokens, so the tokens are reloaded here before the base class starts
         ' updating.
@@ -281,7 +281,7 @@ Public Class FacebookDataSource
         Catch ex As Exception
             ' Any failure here, including a network or parse error, reaches the caller as a login
             ' error.
-            Throw New calneRelException("Unable to login to Facebook, please try logging in again." & vbCrLf & ex.Message)
+            Throw New vMixException("Unable to login to Facebook, please try logging in again." & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -293,10 +293,10 @@ Public Class FacebookDataSource
             If nl IsNot Nothing Then
                 Return nl.InnerText
             Else
-                Throw New calneRelException("ID not found")
+                Throw New vMixException("ID not found")
             End If
         Catch ex As Exception
-            Throw New calneRelException("Could not find entry on Facebook, check to make sure you have the correct permissions and try again." & vbCrLf & ex.Message)
+            Throw New vMixException("Could not find entry on Facebook, check to make sure you have the correct permissions and try again." & vbCrLf & ex.Message)
         End Try
     End Function
 
@@ -486,7 +486,7 @@ Public Class FacebookDataSource
         Dim t = pe.Token
 
         If String.IsNullOrEmpty(t) Then
-            Throw New calneRelException("You do not have permission to access this page. Confirm you are a page admin for " & pe.Name & " and try logging in again.")
+            Throw New vMixException("You do not have permission to access this page. Confirm you are a page admin for " & pe.Name & " and try logging in again.")
         End If
         cbo.Items.Clear()
         cbo.DisplayMember = "DisplayName"
@@ -719,9 +719,9 @@ Public Class FacebookPost
 End Class
 
 Public Class FacebookDataRow
-    Inherits calneRelDataRow
+    Inherits vMixDataRow
     Private m_Comment As FacebookComment
-    Public Sub New(source As calneRelDataSource, c As FacebookComment)
+    Public Sub New(source As vMixDataSource, c As FacebookComment)
         MyBase.New(source, c.ID)
         m_Comment = c
         Me("FromPhoto") = c.FromPhoto

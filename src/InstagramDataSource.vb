@@ -105,7 +105,7 @@ Public Class InstagramDataSource : Inherits vMixDataSource
 
             MyBase.Update()
         Catch ex As Exception
-            SetStatus(vMixDataSourceStatus.Update_Error)
+            SetStatus(calneRelDataSourceStatus.Update_Error)
             Throw
         End Try
     End Sub

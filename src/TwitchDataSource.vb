@@ -2,7 +2,7 @@ Imports System.Xml
 Imports System.ComponentModel
 
 Public Class TwitchDataSource
-    Inherits calneRelDataSource
+    Inherits vMixDataSource
 
 
     Private m_Token As String
@@ -115,7 +115,7 @@ Public Class TwitchDataSource
                         Dim tr As New TwitchDataRow(Me, m_UniqueID.ToString(), c, l)
                         Me.Insert(0, tr)
                     Catch ex As Exception
-                        calneRelMain.WriteError(ex, "Twitch.GetLogin: " & c.Login)
+                        vMixMain.WriteError(ex, "Twitch.GetLogin: " & c.Login)
                     End Try
 
                 Loop
@@ -140,7 +140,7 @@ Public Class TwitchDataSource
 End Class
 
 Public Class TwitchDataRow
-    Inherits calneRelDataRow
+    Inherits vMixDataRow
 
     Public Sub New(t As TwitchDataSource, id As String, i As TwitchChatItem, l As TwitchChatLogin)
         MyBase.New(t, id)

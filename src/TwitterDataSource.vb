@@ -355,7 +355,7 @@ Public Class TwitterDataSource
         Catch ex As Exception
             ' Marks the source as failed before rethrowing, so the status shows the error even if
             ' the caller handles the exception.
-            Me.SetStatus(vMixDataSourceStatus.Update_Error)
+            Me.SetStatus(calneRelDataSourceStatus.Update_Error)
             Throw
         End Try
 

@@ -352,3 +352,15 @@ Class UIButtonShortText
     End Property
 
 End Class
+
+''' <summary>
+''' The palettes that the designers give UIButton.PaletteMode, which ignores the value.
+''' </summary>
+Enum PaletteMode
+    [Default]
+    Inherit
+    Normal
+    Standard
+    Custom
+    Social_Colorful
+End Enum

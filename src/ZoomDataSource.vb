@@ -90,7 +90,7 @@ Public Class ZoomDataSource : Inherits vMixDataSource
         Catch ex As Exception
             ' The source is marked as errored and the exception is rethrown, so the caller still
             ' sees the failure.
-            SetStatus(vMixDataSourceStatus.Update_Error)
+            SetStatus(calneRelDataSourceStatus.Update_Error)
             Throw
         End Try
     End Sub

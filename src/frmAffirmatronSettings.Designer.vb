@@ -65,7 +65,7 @@ Partial Class frmAffirmatronSettings
         Me.OK_Button.ForeColor = System.Drawing.Color.White
         Me.OK_Button.Location = New System.Drawing.Point(3, 3)
         Me.OK_Button.Name = "OK_Button"
-        Me.OK_Button.PaletteMode = lanviNix.UIButton.QAEColorMode.[Default]
+        Me.OK_Button.PaletteMode = lanviNix.PaletteMode.[Default]
         Me.OK_Button.Size = New System.Drawing.Size(94, 43)
         Me.OK_Button.TabIndex = 0
         Me.OK_Button.Text = "OK"
@@ -84,7 +84,7 @@ Partial Class frmAffirmatronSettings
         Me.Cancel_Button.ForeColor = System.Drawing.Color.White
         Me.Cancel_Button.Location = New System.Drawing.Point(103, 3)
         Me.Cancel_Button.Name = "Cancel_Button"
-        Me.Cancel_Button.PaletteMode = lanviNix.UIButton.QAEColorMode.[Default]
+        Me.Cancel_Button.PaletteMode = lanviNix.PaletteMode.[Default]
         Me.Cancel_Button.Size = New System.Drawing.Size(138, 43)
         Me.Cancel_Button.TabIndex = 1
         Me.Cancel_Button.Text = "Cancel"

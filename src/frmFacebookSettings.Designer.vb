@@ -97,7 +97,7 @@ Partial Class frmFacebookSettings
         Me.cmdLogin.ForeColor = System.Drawing.Color.White
         Me.cmdLogin.Location = New System.Drawing.Point(107, 15)
         Me.cmdLogin.Name = "cmdLogin"
-        Me.cmdLogin.PaletteMode = lanviNix.UIPalette.Custom
+        Me.cmdLogin.PaletteMode = lanviNix.PaletteMode.Custom
         Me.cmdLogin.Size = New System.Drawing.Size(377, 45)
         Me.cmdLogin.TabIndex = 14
         Me.cmdLogin.Text = "Login to Facebook"
@@ -130,7 +130,7 @@ Partial Class frmFacebookSettings
         Me.OK_Button.ForeColor = System.Drawing.Color.White
         Me.OK_Button.Location = New System.Drawing.Point(3, 3)
         Me.OK_Button.Name = "OK_Button"
-        Me.OK_Button.PaletteMode = lanviNix.UIPalette.Custom
+        Me.OK_Button.PaletteMode = lanviNix.PaletteMode.Custom
         Me.OK_Button.Size = New System.Drawing.Size(94, 43)
         Me.OK_Button.TabIndex = 0
         Me.OK_Button.Text = "OK"
@@ -149,7 +149,7 @@ Partial Class frmFacebookSettings
         Me.Cancel_Button.ForeColor = System.Drawing.Color.White
         Me.Cancel_Button.Location = New System.Drawing.Point(103, 3)
         Me.Cancel_Button.Name = "Cancel_Button"
-        Me.Cancel_Button.PaletteMode = lanviNix.UIPalette.Custom
+        Me.Cancel_Button.PaletteMode = lanviNix.PaletteMode.Custom
         Me.Cancel_Button.Size = New System.Drawing.Size(138, 43)
         Me.Cancel_Button.TabIndex = 1
         Me.Cancel_Button.Text = "Cancel"
@@ -222,7 +222,7 @@ Partial Class frmFacebookSettings
         Me.cmdFindPosts.ForeColor = System.Drawing.Color.White
         Me.cmdFindPosts.Location = New System.Drawing.Point(282, 61)
         Me.cmdFindPosts.Name = "cmdFindPosts"
-        Me.cmdFindPosts.PaletteMode = lanviNix.UIPalette.Custom
+        Me.cmdFindPosts.PaletteMode = lanviNix.PaletteMode.Custom
         Me.cmdFindPosts.Size = New System.Drawing.Size(83, 27)
         Me.cmdFindPosts.TabIndex = 20
         Me.cmdFindPosts.Text = "Find Posts"

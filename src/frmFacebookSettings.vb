@@ -1,12 +1,12 @@
 Public Class frmFacebookSettings
     Public Provider As FacebookDataSource
-    Private WithEvents m_Client As vMixCloud.OAuthClient
+    Private WithEvents m_Client As calneRelCloud.OAuthClient
 
     Private Sub cmdLogin_Click(sender As Object, e As EventArgs) Handles cmdLogin.Click
         ' Setting the WithEvents field to Nothing also detaches its handlers, so a prior login no
         ' longer reaches this form.
         ClearClient()
-        m_Client = New vMixCloud.OAuthClient("FacebookSocial")
+        m_Client = New calneRelCloud.OAuthClient("FacebookSocial")
         m_Client.BeginLogin()
     End Sub
     Private Sub ClearClient()

@@ -68,7 +68,7 @@ Partial Class frmInstagramSettings
         Me.cmdLogin.ForeColor = System.Drawing.Color.White
         Me.cmdLogin.Location = New System.Drawing.Point(107, 15)
         Me.cmdLogin.Name = "cmdLogin"
-        Me.cmdLogin.PaletteMode = lanviNix.UIPaletteMode.Social_Colorful
+        Me.cmdLogin.PaletteMode = lanviNix.PaletteMode.Social_Colorful
         Me.cmdLogin.Size = New System.Drawing.Size(377, 45)
         Me.cmdLogin.TabIndex = 14
         Me.cmdLogin.Text = "Login to Instagram"
@@ -101,7 +101,7 @@ Partial Class frmInstagramSettings
         Me.OK_Button.ForeColor = System.Drawing.Color.White
         Me.OK_Button.Location = New System.Drawing.Point(3, 3)
         Me.OK_Button.Name = "OK_Button"
-        Me.OK_Button.PaletteMode = lanviNix.UIPaletteMode.Social_Colorful
+        Me.OK_Button.PaletteMode = lanviNix.PaletteMode.Social_Colorful
         Me.OK_Button.Size = New System.Drawing.Size(94, 43)
         Me.OK_Button.TabIndex = 0
         Me.OK_Button.Text = "OK"
@@ -120,7 +120,7 @@ Partial Class frmInstagramSettings
         Me.Cancel_Button.ForeColor = System.Drawing.Color.White
         Me.Cancel_Button.Location = New System.Drawing.Point(103, 3)
         Me.Cancel_Button.Name = "Cancel_Button"
-        Me.Cancel_Button.PaletteMode = lanviNix.UIPaletteMode.Social_Colorful
+        Me.Cancel_Button.PaletteMode = lanviNix.PaletteMode.Social_Colorful
         Me.Cancel_Button.Size = New System.Drawing.Size(138, 43)
         Me.Cancel_Button.TabIndex = 1
         Me.Cancel_Button.Text = "Cancel"

@@ -110,7 +110,7 @@ Partial Class frmTwitchSettings
         Me.cmdLogin.ForeColor = System.Drawing.Color.White
         Me.cmdLogin.Location = New System.Drawing.Point(125, 13)
         Me.cmdLogin.Name = "cmdLogin"
-        Me.cmdLogin.PaletteMode = lanviNix.UIButton.UIPaletteMode.Normal
+        Me.cmdLogin.PaletteMode = lanviNix.PaletteMode.Normal
         Me.cmdLogin.Size = New System.Drawing.Size(377, 45)
         Me.cmdLogin.TabIndex = 24
         Me.cmdLogin.Text = "Login to Twitch"
@@ -128,7 +128,7 @@ Partial Class frmTwitchSettings
         Me.OK_Button.ForeColor = System.Drawing.Color.White
         Me.OK_Button.Location = New System.Drawing.Point(3, 3)
         Me.OK_Button.Name = "OK_Button"
-        Me.OK_Button.PaletteMode = lanviNix.UIButton.UIPaletteMode.Normal
+        Me.OK_Button.PaletteMode = lanviNix.PaletteMode.Normal
         Me.OK_Button.Size = New System.Drawing.Size(94, 43)
         Me.OK_Button.TabIndex = 0
         Me.OK_Button.Text = "OK"
@@ -147,7 +147,7 @@ Partial Class frmTwitchSettings
         Me.Cancel_Button.ForeColor = System.Drawing.Color.White
         Me.Cancel_Button.Location = New System.Drawing.Point(103, 3)
         Me.Cancel_Button.Name = "Cancel_Button"
-        Me.Cancel_Button.PaletteMode = lanviNix.UIButton.UIPaletteMode.Normal
+        Me.Cancel_Button.PaletteMode = lanviNix.PaletteMode.Normal
         Me.Cancel_Button.Size = New System.Drawing.Size(138, 43)
         Me.Cancel_Button.TabIndex = 1
         Me.Cancel_Button.Text = "Cancel"

@@ -22,7 +22,7 @@ Public Class frmTwitchSettings
 
         Catch ex As Exception
 
-            calneRelMain.ShowError(ex, "TwitchSettings")
+            vMixMain.ShowError(ex, "TwitchSettings")
 
         End Try
 
@@ -66,7 +66,7 @@ Public Class frmTwitchSettings
 
         Catch ex As Exception
 
-            calneRelMain.ShowError(ex, "TwitchLogin")
+            vMixMain.ShowError(ex, "TwitchLogin")
 
         End Try
 

@@ -75,7 +75,7 @@ Partial Class frmTwitterSettings
         Me.OK_Button.ForeColor = System.Drawing.Color.White
         Me.OK_Button.Location = New System.Drawing.Point(3, 3)
         Me.OK_Button.Name = "OK_Button"
-        Me.OK_Button.PaletteMode = lanviNix.UIPaletteMode.[Default]
+        Me.OK_Button.PaletteMode = lanviNix.PaletteMode.[Default]
         Me.OK_Button.Size = New System.Drawing.Size(94, 43)
         Me.OK_Button.TabIndex = 0
         Me.OK_Button.Text = "OK"
@@ -94,7 +94,7 @@ Partial Class frmTwitterSettings
         Me.Cancel_Button.ForeColor = System.Drawing.Color.White
         Me.Cancel_Button.Location = New System.Drawing.Point(103, 3)
         Me.Cancel_Button.Name = "Cancel_Button"
-        Me.Cancel_Button.PaletteMode = lanviNix.UIPaletteMode.[Default]
+        Me.Cancel_Button.PaletteMode = lanviNix.PaletteMode.[Default]
         Me.Cancel_Button.Size = New System.Drawing.Size(138, 43)
         Me.Cancel_Button.TabIndex = 1
         Me.Cancel_Button.Text = "Cancel"
@@ -110,7 +110,7 @@ Partial Class frmTwitterSettings
         Me.cmdLogin.ForeColor = System.Drawing.Color.White
         Me.cmdLogin.Location = New System.Drawing.Point(111, 12)
         Me.cmdLogin.Name = "cmdLogin"
-        Me.cmdLogin.PaletteMode = lanviNix.UIPaletteMode.[Default]
+        Me.cmdLogin.PaletteMode = lanviNix.PaletteMode.[Default]
         Me.cmdLogin.Size = New System.Drawing.Size(359, 45)
         Me.cmdLogin.TabIndex = 1
         Me.cmdLogin.Text = "Login to Twitter"

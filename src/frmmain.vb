@@ -12,8 +12,8 @@ Public Class frmmain
 
     Private m_DataInterval As Integer = 0
 
-    Private m_Inputs() As calneRelInput = Nothing
-	Private m_Overlays() As calneRelOverlay = Nothing
+    Private m_Inputs() As vMixInput = Nothing
+	Private m_Overlays() As vMixOverlay = Nothing
     Private m_Startup As Boolean = False
     Private m_OK As Boolean = True
 
@@ -131,11 +131,11 @@ Public Class frmmain
 			cboTitle.DisplayMember = "Title"
 			' Merge by Key rather than rebuilding the list, so a title that is still present keeps
 			' its selection across refreshes. Only "Xaml" and "GT" inputs are listed.
-			For Each Input As calneRelInput In m_Inputs
+			For Each Input As vMixInput In m_Inputs
 
 				If Input.Type = "Xaml" Or Input.Type = "GT" Then
 					Dim found As Boolean = False
-					For Each item As calneRelInput In cboTitle.Items
+					For Each item As vMixInput In cboTitle.Items
 						If item.Key = Input.Key Then
 							found = True
 							Exit For
@@ -156,9 +156,9 @@ Public Class frmmain
 
             ' Iterate backwards so RemoveAt does not shift the indices still to be visited.
             For i As Integer = cboTitle.Items.Count - 1 To 0 Step -1
-                Dim item As calneRelInput = cboTitle.Items(i)
+                Dim item As vMixInput = cboTitle.Items(i)
                 Dim found As Boolean = False
-                For Each Input As calneRelInput In m_Inputs
+                For Each Input As vMixInput In m_Inputs
                     If Input.Key = item.Key Then
                         found = True
                         Exit For
@@ -316,7 +316,7 @@ Public Class frmmain
 
             ' /* calneRel Setup
             Dim vMixuri As Uri = New Uri(My.Settings.calneRelAPI)
-            API = New calneRelAPI(vMixuri)
+            API = New vMixAPI(vMixuri)
             ' The web page port is searched upward from one above the API port. For example, an
             ' API on 8088 tries 8089 to 8189 and returns 8089 if none can be bound.
             CurrentPort = _FindFreePort(vMixuri.Port + 1)
@@ -435,7 +435,7 @@ Public Class frmmain
             Else
                 ' The slow path also saves the queue. Exceptions are swallowed so the timer keeps
                 ' ticking.
-                calneRelMain.Update()
+                vMixMain.Update()
                 SaveQueue()
             End If
 
@@ -626,14 +626,14 @@ Public Class frmmain
             Dim selectedName As String = cboMapping.SelectedItem
             Dim txtValue As TextBox = cboMapping.Parent.Controls(2)
 
-            Mapping(inputName) = New calneRelDataMapping(selectedName, txtValue.Text)
+            Mapping(inputName) = New vMixDataMapping(selectedName, txtValue.Text)
         End If
     End Sub
 
     Private Sub cmdMappings_Click(sender As Object, e As EventArgs) Handles cmdMappings.Click
         Try
             If SelectedTitle Is Nothing Then
-                Throw New calneRelException("Please select a Title first")
+                Throw New vMixException("Please select a Title first")
             End If
 
             Dim frmEdit As New frmEditMappings
