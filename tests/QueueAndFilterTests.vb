@@ -4,6 +4,7 @@ Public Class QueueAndFilterTests
     <Fact>
     Public Sub QueuedRowIsSavedAndLoadedWithItsItemsAndDate()
         Dim row As vMixDataRow = Program.Demo().Items(0)
+        vMixMain.ClearQueue()
         vMixMain.AddToQueue(row.ID)
         vMixMain.SaveQueue()
         vMixMain.ClearQueue()
