@@ -1,18 +1,58 @@
+Imports System.Threading
+Imports System.Windows.Forms
+
 ''' <summary>
-''' The program's shared state, loaded once as frmmain loads it: the data sources, then the saved
-''' queue. Tests that use it run one at a time.
+''' The program as it starts: frmmain shown on a UI thread of its own, which loads the data
+''' sources, the saved queue, the web server and the timers. Tests that use it run one at a time.
 ''' </summary>
 <CollectionDefinition("Program", DisableParallelization:=True)>
 Public Class Program
 
-    Private Shared m_Loaded As Boolean
+    Public Shared Main As frmmain
 
     Public Shared Sub Load()
-        If m_Loaded Then Return
-        m_Loaded = True
-        vMixMain.LoadDataSources()
-        vMixMain.LoadQueue()
+        If Main IsNot Nothing Then Return
+        ' Every run starts from the default settings, whatever an earlier run saved.
+        Global.lanviNix.My.MySettings.Default.Reset()
+        Dim shown As New ManualResetEvent(False)
+        Dim t As New Thread(Sub()
+                                Main = New frmmain
+                                AddHandler Main.Shown, Sub() shown.Set()
+                                Application.Run(Main)
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.IsBackground = True
+        t.Start()
+        shown.WaitOne(30000)
     End Sub
+
+    Public Shared Function OnUI(Of T)(f As Func(Of T)) As T
+        Return Main.Invoke(f)
+    End Function
+
+    Public Shared Sub OnUI(a As Action)
+        Main.Invoke(a)
+    End Sub
+
+    ''' <summary>
+    ''' Checks the condition on the UI thread until it holds, for up to 20 s.
+    ''' </summary>
+    Public Shared Sub WaitFor(condition As Func(Of Boolean))
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        Do Until OnUI(condition)
+            If sw.Elapsed.TotalSeconds > 20 Then Assert.True(False, "Timed out")
+            Thread.Sleep(200)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' Calls the host stand-in's control.
+    ''' </summary>
+    Public Shared Function Host(pathAndQuery As String) As String
+        Using c As New Net.WebClient
+            Return c.DownloadString("http://127.0.0.1:8088" & pathAndQuery)
+        End Using
+    End Function
 
     ''' <summary>
     ''' The Demo source switched on as its widget does it, with one new row.
@@ -20,8 +60,10 @@ Public Class Program
     Public Shared Function Demo() As vMixDataSource
         Load()
         Dim d As vMixDataSource = vMixMain.GetDataSource("Demo")
-        If Not d.IsConnected Then d.Connect()
-        d.Update()
+        SyncLock d
+            If Not d.IsConnected Then d.Connect()
+            d.Update()
+        End SyncLock
         Return d
     End Function
 
