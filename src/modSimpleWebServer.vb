@@ -114,7 +114,12 @@ Friend Class SimpleWebServer
         m_Port = port
         m_Exit = False
         m_Listeners(0) = New TcpListener(IPAddress.Any, m_Port)
-        If (Net.Sockets.Socket.OSSupportsIPv6) Then m_Listeners(1) = New TcpListener(IPAddress.IPv6Any, m_Port)
+        If (Net.Sockets.Socket.OSSupportsIPv6) Then
+            m_Listeners(1) = New TcpListener(IPAddress.IPv6Any, m_Port)
+            ' IPv6 only, as Windows makes it by default; on Linux it would also take IPv4 and clash
+            ' with the first listener's port.
+            m_Listeners(1).Server.SetSocketOption(SocketOptionLevel.IPv6, SocketOptionName.IPv6Only, True)
+        End If
         m_Thread = New Threading.Thread(AddressOf _Thread)
         m_Thread.Start()
     End Sub

@@ -28,7 +28,7 @@ def add_input(type_, title, texts=(), images=()):
 
 
 add_input("GT", "Lower Third.gtzip", ["Headline.Text", "Description.Text", "Name.Text"], ["Avatar.Source", "Logo.Source"])
-add_input("Xaml", "Social.xaml", ["Message", "FromName"], ["FromPhoto"])
+add_input("Xaml", "Social.xaml", ["Message", "FromName"], ["FromPhoto", "Background.Fill.Bitmap"])
 add_input("Colour", "Black")
 
 
