@@ -1,4 +1,5 @@
 Imports System.Drawing
+Imports System.Windows.Forms
 Imports System.Xml
 
 <Collection("Program")>
@@ -57,6 +58,45 @@ Public Class SendTests
         Assert.Equal("1", doc.SelectSingleNode("//overlay[@number='2']").InnerText)
         Dim file As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "lanviNix", Now.ToString("dd MMMM yyyy") & ".log")
         Assert.Contains(vbTab & "Info" & vbTab & "Demo" & vbTab & "Sent: " & row("Message"), IO.File.ReadAllText(file))
+    End Sub
+
+    Private Function OpenMappings() As frmEditMappings
+        Program.Main.BeginInvoke(Sub() Program.Main.cmdMappings.PerformClick())
+        Dim f As frmEditMappings = Nothing
+        Program.WaitFor(Function()
+                            f = Application.OpenForms.OfType(Of frmEditMappings).FirstOrDefault()
+                            Return f IsNot Nothing
+                        End Function)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub EditTitleMappingsHasARowPerFieldAndOkSavesThemAndSendsTheLastEntryAgain()
+        Dim row As vMixDataRow = Program.Demo().Items(0)
+        ChooseTitle("Social.xaml")
+        Map("Message", "Message")
+        vMixMain.Send(row)
+
+        Dim f As frmEditMappings = OpenMappings()
+        Program.OnUI(Sub()
+                         Dim rows = f.pMappings.Controls.Cast(Of Control).ToDictionary(Function(p) p.Controls(0).Text)
+                         Assert.Equal({"Message", "FromName", "FromPhoto", "Background.Fill.Bitmap"}, rows.Keys)
+                         Assert.False(rows("FromPhoto").Controls(2).Enabled)
+                         CType(rows("Message").Controls(1), ComboBox).SelectedItem = "FromName"
+                         rows("Message").Controls(2).Text = "{0}?"
+                         f.cmdOK.PerformClick()
+                     End Sub)
+        Program.WaitFor(Function() Not Application.OpenForms.OfType(Of frmEditMappings).Any())
+        Assert.Equal(row("FromName") & "?", Field("Social.xaml", "Message"))
+
+        f = OpenMappings()
+        Program.OnUI(Sub()
+                         Dim message As Control = f.pMappings.Controls.Cast(Of Control).First(Function(p) p.Controls(0).Text = "Message")
+                         Assert.Equal("FromName", CType(message.Controls(1), ComboBox).SelectedItem)
+                         Assert.Equal("{0}?", message.Controls(2).Text)
+                         f.cmdCancel.PerformClick()
+                     End Sub)
+        Program.WaitFor(Function() Not Application.OpenForms.OfType(Of frmEditMappings).Any())
     End Sub
 
     <Fact>
