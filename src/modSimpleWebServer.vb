@@ -182,7 +182,8 @@ Friend Class SimpleWebServer
                         Dim c() As String = s.Split(" ")
                         method = c(0).ToUpper
                         If c.Length > 1 Then
-                            If Not Uri.TryCreate(c(1), UriKind.Absolute, u) Then
+                            ' Mono takes "/path" for an absolute file URI, which is not the request's URL.
+                            If Not Uri.TryCreate(c(1), UriKind.Absolute, u) OrElse u.IsFile Then
                                 c(1) = "http://localhost:" & m_Port & c(1)
                                 If Not Uri.TryCreate(c(1), UriKind.Absolute, u) Then Exit Do
                             End If

@@ -2,6 +2,18 @@ Namespace My
 
     Partial Friend NotInheritable Class MySettings
 
+        Private m_SaveLock As New Object
+
+        ''' <summary>
+        ''' The timers save the queue while the window saves its choices; under Mono two saves at
+        ''' once fail with a sharing violation on user.config, so they take turns.
+        ''' </summary>
+        Public Overrides Sub Save()
+            SyncLock m_SaveLock
+                MyBase.Save()
+            End SyncLock
+        End Sub
+
         ''' <summary>
         ''' Mono writes a setting that still holds its default as an empty value, which reads back as
         ''' "" instead of the default. Assigning each value before a save makes Mono write it.
