@@ -49,11 +49,12 @@ Public Class MainWindowTests
         Program.OnUI(Sub()
                          Dim f As frmmain = Program.Main
                          f.cboTitle.SelectedIndex = Array.IndexOf(Titles(), "Social.xaml")
+                         f.chkOverlay.Checked = False
                          f.chkOverlay.Checked = True
+                         f.cboOverlay.SelectedIndex = 0
                          f.cboOverlay.SelectedIndex = 2
                      End Sub)
         Dim settings = Global.lanviNix.My.MySettings.Default
-        settings.Reload()
         Assert.Equal("Social.xaml", settings.SelectedTitle)
         Assert.True(settings.TriggerOverlay)
         Assert.Equal(2, settings.OverlayIndex)
@@ -63,7 +64,7 @@ Public Class MainWindowTests
         Program.Host("/control/add?type=Xaml&title=Later.xaml&text=Message")
         Program.WaitFor(Function() Program.Main.cboTitle.Text = "Later.xaml")
         Program.Host("/control/remove?title=Later.xaml")
-        Program.WaitFor(Function() Not Titles().Contains("Later.xaml"))
+        Program.WaitFor(Function() Not Titles().Contains("Later.xaml") AndAlso vMixMain.SelectedTitle IsNot Nothing AndAlso vMixMain.SelectedTitle.Title <> "Later.xaml")
     End Sub
 
     <Fact>

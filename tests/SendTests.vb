@@ -25,6 +25,10 @@ Public Class SendTests
         Return doc.SelectSingleNode("//input[@title='" & title & "']/*[@name='" & name & "']").InnerText
     End Function
 
+    Private Sub SetField(name As String, value As String)
+        Program.Host("/API/?Function=SetText&Input=" & vMixMain.SelectedTitle.Key & "&SelectedName=" & name & "&Value=" & value)
+    End Sub
+
     Private Sub Map(field As String, dataName As String, Optional format As String = "{0}")
         vMixMain.Mapping(field) = New vMixDataMapping(dataName, format)
     End Sub
@@ -38,12 +42,14 @@ Public Class SendTests
         Map("Description.Text", "Blank")
         Map("Avatar.Source", "FromPhoto")
         Map("Logo.Source", "Source")
+        Dim overlay As Integer = Settings.OverlayIndex
         Settings.TriggerOverlay = True
         Settings.OverlayIndex = 1
         Try
             vMixMain.Send(row)
         Finally
             Settings.TriggerOverlay = False
+            Settings.OverlayIndex = overlay
         End Try
 
         Assert.Equal(row("Message") & "!", Field("Lower Third.gtzip", "Headline.Text"))
@@ -105,7 +111,7 @@ Public Class SendTests
         ChooseTitle("Social.xaml")
         Map("Message", "Message")
         vMixMain.Send(row)
-        vMixMain.API.SetText(vMixMain.SelectedTitle, "Message", "changed")
+        SetField("Message", "changed")
         Program.OnUI(Sub() Program.Main.cmdRefresh.PerformClick())
         Assert.Equal(row("Message"), Field("Social.xaml", "Message"))
     End Sub
@@ -118,7 +124,7 @@ Public Class SendTests
         Map("FromName", "FromName")
         Map("Background", "Photo")
         Map("FromPhoto", "Blank")
-        vMixMain.API.SetText(vMixMain.SelectedTitle, "Message", "untouched")
+        SetField("Message", "untouched")
         vMixMain.Send(row)
         Assert.Equal("untouched", Field("Social.xaml", "Message"))
         Assert.Equal(row("FromName"), Field("Social.xaml", "FromName"))
@@ -158,7 +164,7 @@ Public Class SendTests
         Dim sent As New List(Of String)
         Try
             For i As Integer = 1 To 4
-                vMixMain.API.SetText(vMixMain.SelectedTitle, "FromName", "")
+                SetField("FromName", "")
                 vMixMain.SendRecent(2)
                 sent.Add(Field("Social.xaml", "FromName"))
             Next
