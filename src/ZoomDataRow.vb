@@ -18,7 +18,7 @@ Public Class ZoomDataRow : Inherits vMixDataRow
     Public Overrides Function GetPreview() As String
         Dim sb As New System.Text.StringBuilder
         sb.AppendLine("<blockquote>")
-        sb.AppendLine("<table")
+        sb.AppendLine("<table>")
         sb.AppendLine("<tr>")
         sb.AppendLine("<td><img width=""64"" height=""64"" src=""" & HttpUtility.HtmlEncode(Me.Item("FromPhoto")) & """/></td>")
 

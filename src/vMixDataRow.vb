@@ -7,19 +7,23 @@ Imports System.Xml
 Public Class vMixDataRow
 
     Private m_Source As vMixDataSource
+    Private m_SourceName As String
     Private m_ID As String
     Private m_Items As New Dictionary(Of String, Object)
 
     Public Sub New(source As vMixDataSource, id As String)
         m_Source = source
+        m_SourceName = source.Name
         m_ID = id
     End Sub
 
     ''' <summary>
-    ''' Restores a row written by SaveToNode.
+    ''' Restores a row written by SaveToNode. The source is Nothing when it is not loaded; the row
+    ''' keeps its name so that it is saved again.
     ''' </summary>
     Public Sub New(source As vMixDataSource, n As XmlNode)
         m_Source = source
+        m_SourceName = n.SelectSingleNode("source").InnerText
         m_ID = n.Attributes("id").Value
         For Each i As XmlNode In n.SelectNodes("item")
             If i.Attributes("date") IsNot Nothing Then
@@ -47,7 +51,7 @@ Public Class vMixDataRow
     ''' </summary>
     Default Public Property Item(name As String) As Object
         Get
-            If name = "Source" Then Return vMixMain.LocalURL & "/" & m_Source.SourceName
+            If name = "Source" Then Return If(m_Source Is Nothing, Nothing, vMixMain.LocalURL & "/" & m_Source.SourceName)
             If m_Items.ContainsKey(name) Then Return m_Items(name)
             Return Nothing
         End Get
@@ -105,7 +109,7 @@ Public Class vMixDataRow
         Dim doc As XmlDocument = parent.OwnerDocument
         Dim r As XmlElement = doc.CreateElement("row")
         r.SetAttribute("id", m_ID)
-        r.AppendChild(doc.CreateElement("source")).InnerText = m_Source.Name
+        r.AppendChild(doc.CreateElement("source")).InnerText = m_SourceName
         For Each kv As KeyValuePair(Of String, Object) In m_Items
             If kv.Value Is Nothing Then Continue For
             Dim i As XmlElement = doc.CreateElement("item")

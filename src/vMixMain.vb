@@ -542,14 +542,14 @@ Public Class vMixMain
                         If sourceNode IsNot Nothing Then
                             Dim s As String = sourceNode.InnerText
                             Dim row As vMixDataRow = Nothing
-                            ' Only Facebook, IRC, Demo, Twitch and Zoom rows are rebuilt. Saved
+                            ' Only Facebook, IRC, Demo, Twitch and ZoomChat rows are rebuilt. Saved
                             ' rows from any other source are skipped. GetDataSource returns
                             ' Nothing when that source isn't loaded.
                             Select Case s
                                 Case "Facebook" : row = New FacebookDataRow(GetDataSource(s), n)
                                 Case "IRC", "Demo" : row = New vMixDataRow(GetDataSource(s), n)
                                 Case "Twitch" : row = New TwitchDataRow(GetDataSource(s), n)
-                                Case "Zoom" : row = New ZoomDataRow(GetDataSource(s), n)
+                                Case "ZoomChat" : row = New ZoomDataRow(GetDataSource(s), n)
                             End Select
                             If row IsNot Nothing Then
                                 ' The queue is keyed by ID, so a duplicate ID throws here. The

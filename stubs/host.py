@@ -7,9 +7,12 @@ runs:
   /control/add?type=GT&title=NAME&text=A.Text,B.Text&image=C.Source   adds an input (prints its key)
   /control/remove?title=NAME                                         removes inputs of that title
   /control/state                                                     the state as JSON
+  /control/chat?name=NAME&text=TEXT&avatar=URL                       adds a line to the Zoom chat
+GET /zoomchat answers the Zoom meeting's chat lines added so far.
 Usage: python3 stubs/host.py [port]   (default 8088, on 127.0.0.1 only)
 """
 import json, sys, threading, uuid
+from datetime import datetime
 from http.server import BaseHTTPRequestHandler, ThreadingHTTPServer
 from urllib.parse import urlparse, parse_qs
 from xml.sax.saxutils import escape, quoteattr
@@ -18,6 +21,7 @@ lock = threading.Lock()
 inputs = []                      # each: key, number, type, title, texts {name: value}, images {name: value}
 overlays = {n: None for n in range(1, 5)}   # overlay number -> key of the input it shows
 paused = set()
+chats = []                       # the Zoom chat: id, received, name, avatar, text
 
 
 def add_input(type_, title, texts=(), images=()):
@@ -47,6 +51,15 @@ def state_xml():
         shown = [str(n) for n, inp in enumerate(inputs, 1) if inp["key"] == key]
         out.append('<overlay number="%d">%s</overlay>' % (number, "".join(shown)))
     out.append("</overlays></vmix>")
+    return "".join(out)
+
+
+def zoom_chat_xml():
+    out = ["<Chats>"]
+    for c in chats:
+        out.append("<Chat ID=\"%d\" Received=\"%s\" UserName=%s Avatar=%s>%s</Chat>" % (
+            c["id"], c["received"], quoteattr(c["name"]), quoteattr(c["avatar"]), escape(c["text"])))
+    out.append("</Chats>")
     return "".join(out)
 
 
@@ -93,6 +106,10 @@ def control(path, q):
         title = q.get("title", [""])[0]
         inputs[:] = [i for i in inputs if i["title"] != title]
         return "removed"
+    if path == "/control/chat":
+        chats.append({"id": len(chats) + 1, "received": datetime.now().isoformat(timespec="seconds"),
+                      "name": q.get("name", [""])[0], "text": q.get("text", [""])[0], "avatar": q.get("avatar", [""])[0]})
+        return str(len(chats))
     if path == "/control/state":
         return json.dumps({"inputs": inputs, "overlays": overlays, "paused": sorted(paused)})
     return None
@@ -105,6 +122,8 @@ class Handler(BaseHTTPRequestHandler):
         with lock:
             if url.path.rstrip("/") == "/API" or url.path == "/api/":
                 body, kind = (run_function(q) if "Function" in q else state_xml()), "text/xml"
+            elif url.path == "/zoomchat":
+                body, kind = zoom_chat_xml(), "text/xml"
             else:
                 body, kind = control(url.path, q), "text/plain"
         if body is None:

@@ -2,7 +2,8 @@
 # Starts the stand-ins of stubs/ that are not running yet, then runs the given command beside them:
 # the credential store library on LD_LIBRARY_PATH, MONO_IOMAP=all, the host API stand-in on
 # 127.0.0.1:8088, the online services stand-in on 127.0.0.1:443 (its host names mapped in /etc/hosts,
-# its certificate authority trusted by Mono), and Xvfb on :99 where no display is set.
+# its certificate authority trusted by Mono), the IRC server ngircd on 127.0.0.1:6667, and Xvfb on
+# :99 where no display is set.
 set -e
 here=$(cd "$(dirname "$0")" && pwd)
 mkdir -p "$here/bin"
@@ -23,5 +24,6 @@ if [ ! -f "$here/bin/server.crt" ] || [ "$here/services.py" -nt "$here/bin/serve
   cert-sync --quiet --user "$here/bin/ca.crt"
   pkill -f "$here/services.py" || true
 fi
+(exec 3<>/dev/tcp/127.0.0.1/6667) 2>/dev/null || ngircd -f "$here/ngircd.conf"
 curl -s -o /dev/null --cacert "$here/bin/ca.crt" https://media.demo.example/x.png || { python3 "$here/services.py" "$here/bin/server.crt" "$here/bin/server.key" >/dev/null 2>&1 & sleep 1; }
 "$@"
