@@ -86,6 +86,10 @@ Public Class IRCDataSource
             _Send("NICK " & m_Nickname)
             _Send("USER unknown localhost localhost :unknown")
 
+            ' Marked connected before the receive thread starts, so that a refusal it reads, such as
+            ' a nickname in use, is the status that stays.
+            MyBase.Connect()
+
             ' Start receive thread
             m_ReceiveThread = New Thread(AddressOf _ReceiveThread)
             m_ReceiveThread.Start()
@@ -95,8 +99,6 @@ Public Class IRCDataSource
             _SetSetting("Nickname", m_Nickname)
             _SetSetting("Channel", m_Channel)
             _SetSetting("Server", server)
-
-            MyBase.Connect()
 
         Catch ex As Exception
             ' Any failure leaves the status at Connect_Error and rethrows to the caller.

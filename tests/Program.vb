@@ -46,6 +46,34 @@ Public Class Program
     End Sub
 
     ''' <summary>
+    ''' Opens a modal dialog on the UI thread as a click does, and returns it once it shows.
+    ''' </summary>
+    Public Shared Function Dialog(Of T As Form)(open As Action) As T
+        Dim before As List(Of T) = OnUI(Function() Application.OpenForms.OfType(Of T).ToList())
+        Main.BeginInvoke(open)
+        Dim f As T = Nothing
+        WaitFor(Function()
+                    f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(o) o.Visible And Not before.Contains(o))
+                    Return f IsNot Nothing
+                End Function)
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' The widget of a data source in the main window.
+    ''' </summary>
+    Public Shared Function Source(name As String) As vMixDataSource
+        Load()
+        Return vMixMain.GetDataSource(name)
+    End Function
+
+    Public Shared Function Widget(name As String) As DataSourceWidget
+        Load()
+        Dim field As Reflection.FieldInfo = GetType(DataSourceWidget).GetField("_m_DataSource", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return OnUI(Function() Main.fDataSources.Controls.OfType(Of DataSourceWidget).First(Function(w) CType(field.GetValue(w), vMixDataSource).Name = name))
+    End Function
+
+    ''' <summary>
     ''' Calls the host stand-in's control.
     ''' </summary>
     Public Shared Function Host(pathAndQuery As String) As String

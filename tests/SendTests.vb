@@ -67,13 +67,7 @@ Public Class SendTests
     End Sub
 
     Private Function OpenMappings() As frmEditMappings
-        Program.Main.BeginInvoke(Sub() Program.Main.cmdMappings.PerformClick())
-        Dim f As frmEditMappings = Nothing
-        Program.WaitFor(Function()
-                            f = Application.OpenForms.OfType(Of frmEditMappings).FirstOrDefault()
-                            Return f IsNot Nothing
-                        End Function)
-        Return f
+        Return Program.Dialog(Of frmEditMappings)(Sub() Program.Main.cmdMappings.PerformClick())
     End Function
 
     <Fact>
@@ -92,8 +86,8 @@ Public Class SendTests
                          rows("Message").Controls(2).Text = "{0}?"
                          f.cmdOK.PerformClick()
                      End Sub)
-        Program.WaitFor(Function() Not Application.OpenForms.OfType(Of frmEditMappings).Any())
-        Assert.Equal(row("FromName") & "?", Field("Social.xaml", "Message"))
+        ' The code after ShowDialog runs once the dialog's loop has ended.
+        Program.WaitFor(Function() Field("Social.xaml", "Message") = row("FromName") & "?")
 
         f = OpenMappings()
         Program.OnUI(Sub()
@@ -102,7 +96,7 @@ Public Class SendTests
                          Assert.Equal("{0}?", message.Controls(2).Text)
                          f.cmdCancel.PerformClick()
                      End Sub)
-        Program.WaitFor(Function() Not Application.OpenForms.OfType(Of frmEditMappings).Any())
+        Program.WaitFor(Function() Not f.Visible)
     End Sub
 
     <Fact>
