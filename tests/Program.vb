@@ -74,6 +74,26 @@ Public Class Program
     End Function
 
     ''' <summary>
+    ''' Calls the online services stand-in's control.
+    ''' </summary>
+    Public Shared Sub Services(pathAndQuery As String)
+        Using c As New Net.WebClient
+            c.DownloadString("http://127.0.0.1:7443" & pathAndQuery)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The text of the message box that shows, and closes it.
+    ''' </summary>
+    Public Shared Function MessageBoxText(open As Action) As String
+        ' Mono's message box draws its text; the form keeps it in a field.
+        Dim box As Form = Dialog(Of Form)(open)
+        Dim text As String = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)
+        OnUI(Sub() box.Close())
+        Return text
+    End Function
+
+    ''' <summary>
     ''' Calls the host stand-in's control.
     ''' </summary>
     Public Shared Function Host(pathAndQuery As String) As String

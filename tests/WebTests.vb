@@ -99,6 +99,7 @@ Public Class WebTests
     Public Sub SendWithoutAnIDOrATitleAnswersAnError()
         Dim row As vMixDataRow = Program.Demo().Items(0)
         Assert.Equal(Tuple.Create(500, "Null ID"), [Get]("/send.aspx"))
+        Program.WaitFor(Function() vMixMain.SelectedTitle IsNot Nothing)
         Dim title As vMixInput = vMixMain.SelectedTitle
         vMixMain.SelectedTitle = Nothing
         Try
