@@ -12,8 +12,13 @@ Public Class Program
 
     Public Shared Sub Load()
         If Main IsNot Nothing Then Return
-        ' Every run starts from the default settings, whatever an earlier run saved.
-        Global.lanviNix.My.MySettings.Default.Reset()
+        ' Every run starts from the default settings, whatever an earlier run saved (Mono's Reset
+        ' keeps them).
+        Dim settings = Global.lanviNix.My.MySettings.Default
+        For Each p As System.Configuration.SettingsProperty In settings.Properties
+            settings(p.Name) = System.ComponentModel.TypeDescriptor.GetConverter(p.PropertyType).ConvertFromInvariantString(p.DefaultValue)
+        Next
+        settings.Save()
         Dim shown As New ManualResetEvent(False)
         Dim t As New Thread(Sub()
                                 Main = New frmmain

@@ -114,6 +114,7 @@ Public Class SendTests
     Public Sub MappingFallsBackToTheShortNameAndNoneLeavesTheFieldAlone()
         Dim row As vMixDataRow = Program.Demo().Items(0)
         ChooseTitle("Social.xaml")
+        Settings.MappingsXML = ""
         Map("Message", "None")
         Map("FromName", "FromName")
         Map("Background", "Photo")
