@@ -172,4 +172,27 @@ Public Class SendTests
         Assert.Equal({rows(0)("FromName"), rows(1)("FromName"), "", ""}, sent)
     End Sub
 
+    <Fact>
+    Public Sub AutomaticUpdateFromTheWindowSendsTheNewestEntryEveryFewSeconds()
+        ChooseTitle("Social.xaml")
+        Map("FromName", "FromName")
+        Dim demo As vMixDataSource = Program.Demo()
+        SetField("FromName", "")
+        Program.OnUI(Sub()
+                         Dim f As frmmain = Program.Main
+                         f.txtSeconds.Text = "1"
+                         f.cboRotation.SelectedItem = "1"
+                         f.chkAuto.Checked = True
+                     End Sub)
+        Try
+            Program.WaitFor(Function() Field("Social.xaml", "FromName") = demo.Items(0)("FromName"))
+            SetField("FromName", "")
+            Program.WaitFor(Function() Field("Social.xaml", "FromName") <> "")
+        Finally
+            Program.OnUI(Sub() Program.Main.chkAuto.Checked = False)
+        End Try
+        Assert.Equal(1, Settings.AutoSeconds)
+        Assert.Equal(1, Settings.AutoRotation)
+    End Sub
+
 End Class
