@@ -5,9 +5,13 @@ Public Class frmFacebookSettings
     Private Sub cmdLogin_Click(sender As Object, e As EventArgs) Handles cmdLogin.Click
         ' Setting the WithEvents field to Nothing also detaches its handlers, so a prior login no
         ' longer reaches this form.
-        ClearClient()
-        m_Client = New calneRelCloud.OAuthClient("FacebookSocial")
-        m_Client.BeginLogin()
+        Try
+            ClearClient()
+            m_Client = New calneRelCloud.OAuthClient("FacebookSocial")
+            m_Client.BeginLogin()
+        Catch ex As Exception
+            vMixMain.ShowError(ex, "Facebook.Login")
+        End Try
     End Sub
     Private Sub ClearClient()
         If m_Client IsNot Nothing Then

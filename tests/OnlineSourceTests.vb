@@ -59,6 +59,7 @@ Public Class OnlineSourceTests
         d.Token = user
 
         Dim f As frmFacebookSettings = Program.Dialog(Of frmFacebookSettings)(Sub() d.ShowDialog())
+        Assert.StartsWith("calneRel Registration could not be found." & vbCrLf, Program.MessageBoxText(Sub() f.cmdLogin.PerformClick()))
         Program.OnUI(Sub()
                          Assert.Equal("My Page", f.cboPages.Text)
                          f.cmdFindPosts.PerformClick()
@@ -99,6 +100,7 @@ Public Class OnlineSourceTests
     <Fact>
     Public Sub YouTubeReadsTheLiveChatOfTheActiveBroadcastAndRefusesWithoutOne()
         Dim d As vMixDataSource = Program.Source("YouTube")
+        Assert.Equal("calneRel Registration could not be found.", Assert.ThrowsAny(Of Exception)(Sub() d.ShowDialog()).Message)
         Dim token As String = Unique("yt")
         Dim chat As String = Unique("chat")
         Program.Services("/youtube/token?token=" & token)
