@@ -141,9 +141,9 @@ Public Class TwitchChatClient
     ''' Returns the refreshed token, not the one from the dialog. Returns an empty string if the
     ''' dialog is cancelled or no token results.
     ''' </summary>
-    Private Shared Function GetToken() As String
+    Friend Shared Function GetToken(Optional typeName As String = "Twitch") As String
 
-        Using auth = New calneRelCloud.OAuthClient("Twitch")
+        Using auth = New calneRelCloud.OAuthClient(typeName)
 
             Using frm = New frmOAuth()
 

@@ -34,16 +34,12 @@ Public Class YouTubeDataSource
         End Get
     End Property
 
+    ''' <summary>
+    ''' Logs in through the calneRel cloud as the Twitch login does, and keeps the token.
+    ''' </summary>
     Public Overrides Sub ShowDialog()
-        Using auth = New calneRelCloud.OAuthClient("YouTube")
-            Using frm = New frmOAuth()
-                frm.Auth = auth
-                If frm.ShowDialog() = DialogResult.OK AndAlso Not String.IsNullOrEmpty(auth.Token) Then
-                    Dim t As calneRelCloud.OAuthToken = auth.RefreshToken(auth.Token)
-                    If t IsNot Nothing Then _SetSetting("Token", t.Token)
-                End If
-            End Using
-        End Using
+        Dim token As String = TwitchChatClient.GetToken("YouTube")
+        If Not String.IsNullOrEmpty(token) Then _SetSetting("Token", token)
     End Sub
 
     Public Overrides Sub Connect()
