@@ -3,16 +3,13 @@
 # the credential store library on LD_LIBRARY_PATH, MONO_IOMAP=all, the host API stand-in on
 # 127.0.0.1:8088, the online services stand-in on 127.0.0.1:443 (its host names mapped in /etc/hosts,
 # its certificate authority trusted by Mono), the IRC server ngircd on 127.0.0.1:6667, and Xvfb on
-# :99 where no display is set.
+# a free display (xvfb-run -a) where no display is set.
 set -e
 here=$(cd "$(dirname "$0")" && pwd)
 mkdir -p "$here/bin"
 [ "$here/bin/libadvapi32.so" -nt "$here/advapi32.c" ] || gcc -shared -fPIC -o "$here/bin/libadvapi32.so" "$here/advapi32.c"
 export LD_LIBRARY_PATH="$here/bin${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}" MONO_IOMAP=all
-if [ -z "$DISPLAY" ]; then
-  export DISPLAY=:99
-  [ -e /tmp/.X11-unix/X99 ] || { Xvfb :99 -screen 0 1280x900x24 >/dev/null 2>&1 & sleep 1; }
-fi
+[ -n "$DISPLAY" ] || set -- xvfb-run -a -s "-screen 0 1280x900x24" "$@"
 curl -s -o /dev/null http://127.0.0.1:8088/API/ || { python3 "$here/host.py" 8088 >/dev/null 2>&1 & sleep 1; }
 hosts=$(python3 -c "import sys; sys.path.insert(0, '$here'); import services; print(' '.join(services.HOSTS))")
 grep -q "^127.0.0.1 $hosts\$" /etc/hosts || echo "127.0.0.1 $hosts" >> /etc/hosts
