@@ -70,9 +70,8 @@ Public Class YouTubeDataSource
                     r("FromPhoto") = m.ProfileImageUrl
                     r("FromName") = m.DisplayName
                     r("Message") = m.DisplayMessage
-                    Dim created As Date = Now
-                    Date.TryParse(m.PublishedAt, created)
-                    r("Created") = created
+                    Dim created As Date
+                    r("Created") = If(Date.TryParse(m.PublishedAt, created), created, Now)
                     Insert(0, r)
                 End If
             Next

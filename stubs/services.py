@@ -90,7 +90,7 @@ def control(path, q):
             n = next(ids)
             youtube["messages"].setdefault(arg(q, "chat"), []).append({
                 "id": "LCC.%d-%s" % (n, arg(q, "chat")),
-                "snippet": {"type": arg(q, "type", "textMessageEvent"), "displayMessage": arg(q, "text"), "publishedAt": now().isoformat()},
+                "snippet": {"type": arg(q, "type", "textMessageEvent"), "displayMessage": arg(q, "text"), "publishedAt": arg(q, "at", now().isoformat())},
                 "authorDetails": {"displayName": arg(q, "name"), "profileImageUrl": "https://www.googleapis.com/avatars/%d.jpg" % n}})
         elif path == "/bluesky/post":
             n = next(ids)

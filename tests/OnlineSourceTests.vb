@@ -109,7 +109,7 @@ Public Class OnlineSourceTests
         Assert.Equal("No active YouTube live broadcast was found", ex.Message)
 
         Program.Services("/youtube/broadcast?token=" & token & "&id=b1&title=Live&chat=" & chat)
-        Program.Services("/youtube/message?chat=" & chat & "&name=Yan&text=first")
+        Program.Services("/youtube/message?chat=" & chat & "&name=Yan&text=first&at=2026-01-02T03:04:05Z")
         Program.Services("/youtube/message?chat=" & chat & "&name=Zoe&text=second")
         SwitchOn("YouTube")
         Program.Services("/youtube/message?chat=" & chat & "&name=Yan&text=third")
@@ -117,6 +117,7 @@ Public Class OnlineSourceTests
         Assert.Equal({"third", "second", "first"}, d.Items.Select(Function(r) CStr(r("Message"))))
         Assert.Equal("Zoe", d.Items(1)("FromName"))
         Assert.EndsWith(".jpg", d.Items(1)("FromPhoto"))
+        Assert.Equal(New Date(2026, 1, 2, 3, 4, 5), CDate(d.Items(2)("Created")).ToUniversalTime())
         d.Disconnect()
     End Sub
 
