@@ -15,10 +15,10 @@ hosts=$(python3 -c "import sys; sys.path.insert(0, '$here'); import services; pr
 grep -q "^127.0.0.1 $hosts\$" /etc/hosts || echo "127.0.0.1 $hosts" >> /etc/hosts
 if [ ! -f "$here/bin/server.crt" ] || [ "$here/services.py" -nt "$here/bin/server.crt" ]; then
   openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=calneRel stand-in CA $(date +%s%N)" -keyout "$here/bin/ca.key" -out "$here/bin/ca.crt" 2>/dev/null
+  cert-sync --quiet --user "$here/bin/ca.crt"
   openssl req -newkey rsa:2048 -nodes -subj "/CN=services stand-in" -keyout "$here/bin/server.key" -out "$here/bin/server.csr" 2>/dev/null
   printf 'subjectAltName=%s\n' "$(for h in $hosts; do printf 'DNS:%s,' "$h"; done | sed 's/,$//')" > "$here/bin/san.ext"
   openssl x509 -req -in "$here/bin/server.csr" -CA "$here/bin/ca.crt" -CAkey "$here/bin/ca.key" -CAcreateserial -days 3650 -extfile "$here/bin/san.ext" -out "$here/bin/server.crt" 2>/dev/null
-  cert-sync --quiet --user "$here/bin/ca.crt"
   pkill -f "$here/services.py" || true
 fi
 (exec 3<>/dev/tcp/127.0.0.1/6667) 2>/dev/null || ngircd -f "$here/ngircd.conf"
