@@ -22,15 +22,6 @@ Public Class DemoDataSource
         End Get
     End Property
 
-    ''' <summary>
-    ''' Updated with the chats, so a new entry comes every 5 s.
-    ''' </summary>
-    Public Overrides ReadOnly Property IsFastUpdate As Boolean
-        Get
-            Return True
-        End Get
-    End Property
-
     Public Overrides ReadOnly Property Name As String
         Get
             Return "Demo"

@@ -10,20 +10,28 @@ Public Class LocalSourceTests
     End Sub
 
     <Fact>
-    Public Sub DemoWidgetSwitchesOnAddsAnEntryEveryFiveSecondsAndSwitchesOff()
+    Public Sub DemoWidgetSwitchesOnWithAnEntryAddsOneAtEachSlowUpdateAndSwitchesOff()
         Dim w As DataSourceWidget = Program.Widget("Demo")
         Dim demo As vMixDataSource = Program.Source("Demo")
         If demo.IsConnected Then Click(w)
+        Dim count As Integer = demo.Count
         Click(w)
         Assert.True(demo.IsConnected)
+        Assert.True(demo.Count > count)
         Program.WaitFor(Function() w.cmdOnOff.Text = "Off" And w.lblStatus.BackColor = Color.DarkGreen)
-        Dim count As Integer = demo.Count
-        Program.WaitFor(Function() demo.Count > count And w.lblStatus.Text = demo.Count.ToString())
+        SyncLock demo ' keeps the program's own timer out while counting
+            count = demo.Count
+            vMixMain.UpdateFast()
+            Assert.Equal(count, demo.Count)
+            vMixMain.Update()
+            Assert.Equal(count + 1, demo.Count)
+        End SyncLock
+        Program.WaitFor(Function() w.lblStatus.Text = demo.Count.ToString())
         Click(w)
         Assert.False(demo.IsConnected)
         Assert.Equal("On", Program.OnUI(Function() w.cmdOnOff.Text))
         count = demo.Count
-        Threading.Thread.Sleep(6000)
+        vMixMain.Update()
         Assert.Equal(count, demo.Count)
     End Sub
 
