@@ -98,7 +98,8 @@ Public Class frmmain
             Next
             ' Restores the saved overlay. Setting it raises cboOverlay_SelectedIndexChanged, which
             ' saves the same index back.
-            cboOverlay.SelectedIndex = My.Settings.OverlayIndex
+            ' An index the host no longer has leaves no overlay selected.
+            If My.Settings.OverlayIndex < cboOverlay.Items.Count Then cboOverlay.SelectedIndex = My.Settings.OverlayIndex
         End If
 
     End Sub
@@ -235,23 +236,24 @@ Public Class frmmain
         If m_WebTimer IsNot Nothing Then
             m_WebTimer.Dispose()
         End If
-        m_WebTimer = New System.Threading.Timer(AddressOf _WebTimer, Nothing, TimeSpan.FromSeconds(0), TimeSpan.FromSeconds(5))
+        ' Started once the field is set, because _WebTimer locks on it.
+        m_WebTimer = New System.Threading.Timer(AddressOf _WebTimer, Nothing, Timeout.InfiniteTimeSpan, Timeout.InfiniteTimeSpan)
+        m_WebTimer.Change(TimeSpan.FromSeconds(0), TimeSpan.FromSeconds(5))
     End Sub
 
     Private Sub _CreateSendTimer()
         Dim seconds As Integer = My.Settings.AutoSeconds
-        ' A value of 0 means no interval was set, so a 20 s period is used instead.
-        If seconds = 0 Then
+        ' A value of 0 or less means no interval was set, so a 20 s period is used instead.
+        If seconds <= 0 Then
             seconds = 20
         End If
 
         ' Change keeps the same Timer instance, which _SendTimer also uses as its lock object. A
         ' due time of 0 sends once right away with the new period.
         If m_SendTimer Is Nothing Then
-            m_SendTimer = New System.Threading.Timer(AddressOf _SendTimer, Nothing, TimeSpan.FromSeconds(0), TimeSpan.FromSeconds(seconds))
-        Else
-            m_SendTimer.Change(TimeSpan.FromSeconds(0), TimeSpan.FromSeconds(seconds))
+            m_SendTimer = New System.Threading.Timer(AddressOf _SendTimer, Nothing, Timeout.InfiniteTimeSpan, Timeout.InfiniteTimeSpan)
         End If
+        m_SendTimer.Change(TimeSpan.FromSeconds(0), TimeSpan.FromSeconds(seconds))
 
     End Sub
 
@@ -264,9 +266,11 @@ Public Class frmmain
             m_UpdateTimerFast.Dispose()
         End If
         ' The slow timer also saves the queue every 20 s; the fast one runs every 5 s. Both fire
-        ' immediately on creation.
-        m_UpdateTimer = New System.Threading.Timer(AddressOf _UpdateTimer, Nothing, TimeSpan.FromSeconds(0), TimeSpan.FromSeconds(20))
-        m_UpdateTimerFast = New System.Threading.Timer(AddressOf _UpdateTimerFast, Nothing, TimeSpan.FromSeconds(0), TimeSpan.FromSeconds(5))
+        ' immediately once their fields are set.
+        m_UpdateTimer = New System.Threading.Timer(AddressOf _UpdateTimer, Nothing, Timeout.InfiniteTimeSpan, Timeout.InfiniteTimeSpan)
+        m_UpdateTimerFast = New System.Threading.Timer(AddressOf _UpdateTimerFast, Nothing, Timeout.InfiniteTimeSpan, Timeout.InfiniteTimeSpan)
+        m_UpdateTimer.Change(TimeSpan.FromSeconds(0), TimeSpan.FromSeconds(20))
+        m_UpdateTimerFast.Change(TimeSpan.FromSeconds(0), TimeSpan.FromSeconds(5))
     End Sub
 
 
@@ -433,14 +437,14 @@ Public Class frmmain
                 UpdateFast()
 
             Else
-                ' The slow path also saves the queue. Exceptions are swallowed so the timer keeps
-                ' ticking.
+                ' The slow path also saves the queue. Exceptions are logged, not thrown, so the timer
+                ' keeps ticking.
                 vMixMain.Update()
                 SaveQueue()
             End If
 
-        Catch
-
+        Catch ex As Exception
+            WriteError(ex, "UpdateDataSource")
         End Try
     End Sub
 
