@@ -120,7 +120,7 @@ Public Class vMixAPI
     Public Sub SetText(inp As vMixInput, selectedName As String, value As String)
 
         Dim u As New Uri(m_URL, "/API/?Function=SetText&Input=" & inp.Key &
-                         "&SelectedName=" & selectedName &
+                         "&SelectedName=" & HttpUtility.UrlEncode(selectedName, System.Text.Encoding.UTF8) &
                          "&Value=" & HttpUtility.UrlEncode(value, System.Text.Encoding.UTF8))
 
         Try
@@ -134,7 +134,7 @@ Public Class vMixAPI
     Public Sub SetImage(inp As vMixInput, selectedName As String, value As String)
 
         Dim u As New Uri(m_URL, "/API/?Function=SetImage&Input=" & inp.Key &
-                         "&SelectedName=" & selectedName &
+                         "&SelectedName=" & HttpUtility.UrlEncode(selectedName, System.Text.Encoding.UTF8) &
                          "&Value=" & HttpUtility.UrlEncode(value, System.Text.Encoding.UTF8))
 
         Try

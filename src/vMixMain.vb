@@ -175,9 +175,11 @@ Public Class vMixMain
         ' present are detected with List.Contains.
         Dim l As New List(Of vMixDataRow)
         'Always include everything already in the queue
-        For Each s As vMixDataRow In m_Queue.Values
-            l.Add(s)
-        Next
+        SyncLock m_Queue
+            For Each s As vMixDataRow In m_Queue.Values
+                l.Add(s)
+            Next
+        End SyncLock
 
         If Not queuedOnly Then
             For Each d As vMixDataSource In m_DataSources
@@ -330,9 +332,10 @@ Public Class vMixMain
                                         IO.File.WriteAllBytes(pth, b)
                                     End If
                                 Catch ex As Exception
-                                    ' A failed download is logged, and the field is still added
-                                    ' with the computed path.
+                                    ' A failed download is logged, and the field gets the blank
+                                    ' image.
                                     WriteError(ex, "ImageDownload: " & pth)
+                                    pth = blank
                                 End Try
                             End If
                             lstPictures.Add({txtName, pth})
@@ -382,7 +385,12 @@ Public Class vMixMain
                 Next
 
                 For Each lst As String() In lstTexts
-                    API.SetText(SelectedTitle, lst(0), lst(1))
+                    Try
+                        ' Each text failure is logged on its own too, so render is still resumed.
+                        API.SetText(SelectedTitle, lst(0), lst(1))
+                    Catch ex As Exception
+                        WriteError(ex, "SetText")
+                    End Try
                 Next
 
                 Try
@@ -402,7 +410,7 @@ Public Class vMixMain
 
                     End If
                 Catch ex As Exception
-
+                    WriteError(ex, "OverlayInputIn")
                 End Try
 
             End SyncLock

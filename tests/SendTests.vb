@@ -66,6 +66,22 @@ Public Class SendTests
         Assert.Contains(vbTab & "Info" & vbTab & "Demo" & vbTab & "Sent: " & row("Message"), IO.File.ReadAllText(file))
     End Sub
 
+    <Fact>
+    Public Sub FieldWithAnAmpersandInItsNameIsSetAndRenderResumes()
+        Dim row As vMixDataRow = Program.Demo().Items(0)
+        Program.Host("/control/add?type=Xaml&title=QA.xaml&text=" & Uri.EscapeDataString("Q&A"))
+        Try
+            ChooseTitle("QA.xaml")
+            Map("Q&A", "Message")
+            vMixMain.Send(row)
+            Assert.Equal(row("Message"), Field("QA.xaml", "Q&A"))
+            Dim state As String = Program.Host("/control/state")
+            Assert.DoesNotContain(vMixMain.SelectedTitle.Key, state.Substring(state.IndexOf("""paused""")))
+        Finally
+            Program.Host("/control/remove?title=QA.xaml")
+        End Try
+    End Sub
+
     Private Function OpenMappings() As frmEditMappings
         Return Program.Dialog(Of frmEditMappings)(Sub() Program.Main.cmdMappings.PerformClick())
     End Function
