@@ -28,6 +28,8 @@ Public Class BlueskyDataRow : Inherits vMixDataRow
     End Sub
 
     Public Overrides Function GetPreview() As String
+        ' A row restored from stored XML has no post, so it gets the preview built from its items.
+        If m_Post Is Nothing Then Return MyBase.GetPreview()
         Dim sb As New StringBuilder
         ' Both values are HTML-encoded because they sit inside double-quoted attributes.
         sb.AppendLine("<blockquote class=""bluesky-embed"" data-bluesky-uri=""" & HttpUtility.HtmlEncode(m_Post.URI) & """ data-bluesky-cid=""" & HttpUtility.HtmlEncode(m_Post.ID) & """></blockquote>")
@@ -36,7 +38,8 @@ Public Class BlueskyDataRow : Inherits vMixDataRow
     End Function
 
     ''' <summary>
-    ''' Rebuilds a row from a stored XML node. The post field is not assigned on this path.
+    ''' Rebuilds a row from a stored XML node. The post field is not assigned on this path, so the
+    ''' preview falls back to the items.
     ''' </summary>
     Public Sub New(ByVal source As BlueskyDataSource, n As System.Xml.XmlNode)
         MyBase.New(source, n)

@@ -737,6 +737,8 @@ Public Class FacebookDataRow
     End Sub
 
     Public Overrides Function GetPreview() As String
+        ' A row restored from stored XML has no comment, so it gets the preview built from its items.
+        If m_Comment Is Nothing Then Return MyBase.GetPreview()
         Dim sb As New Text.StringBuilder
         sb.AppendLine("<blockquote>")
 

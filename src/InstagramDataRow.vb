@@ -27,8 +27,10 @@ Public Class InstagramDataRow : Inherits vMixDataRow
 
     Public Overrides Function GetPreview() As String
 
+        ' A row restored from stored XML has no image, so it gets the preview built from its items.
+        If m_Image Is Nothing Then Return MyBase.GetPreview()
         Dim sb As New StringBuilder
-        sb.AppendLine("<table")
+        sb.AppendLine("<table>")
         sb.AppendLine("<tr>")
         sb.AppendLine("<td><img src=""" & HttpUtility.HtmlEncode(m_Image.FromPhoto) & """/></td>")
 

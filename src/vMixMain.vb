@@ -550,11 +550,12 @@ Public Class vMixMain
                         If sourceNode IsNot Nothing Then
                             Dim s As String = sourceNode.InnerText
                             Dim row As vMixDataRow = Nothing
-                            ' Only Facebook, IRC, Demo, Twitch and ZoomChat rows are rebuilt. Saved
-                            ' rows from any other source are skipped. GetDataSource returns
+                            ' Only Facebook, Bluesky, IRC, Demo, Twitch and ZoomChat rows are rebuilt.
+                            ' Saved rows from any other source are skipped. GetDataSource returns
                             ' Nothing when that source isn't loaded.
                             Select Case s
                                 Case "Facebook" : row = New FacebookDataRow(GetDataSource(s), n)
+                                Case "Bluesky" : row = New BlueskyDataRow(GetDataSource(s), n)
                                 Case "IRC", "Demo" : row = New vMixDataRow(GetDataSource(s), n)
                                 Case "Twitch" : row = New TwitchDataRow(GetDataSource(s), n)
                                 Case "ZoomChat" : row = New ZoomDataRow(GetDataSource(s), n)

@@ -110,6 +110,23 @@ Public Class WebTests
     End Sub
 
     <Fact>
+    Public Sub SavedFacebookAndBlueskyRowsComeBackWithAPreview()
+        Program.Load()
+        Dim settings = Global.lanviNix.My.MySettings.Default
+        vMixMain.ClearQueue()
+        settings.QueueXML = "<rows><row id='fb-saved'><source>Facebook</source><item name='FromName'>Ann</item></row>" &
+                            "<row id='bs-saved'><source>Bluesky</source><item name='FromName'>Bob</item></row></rows>"
+        Try
+            vMixMain.LoadQueue()
+            Assert.Contains("<td>Ann</td>", [Get]("/preview.aspx?ID=fb-saved").Item2)
+            Assert.Contains("<td>Bob</td>", [Get]("/preview.aspx?ID=bs-saved").Item2)
+        Finally
+            vMixMain.ClearQueue()
+            settings.QueueXML = ""
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub OAuthCallbackAnswersTheLoginPage()
         Assert.Contains("Login process completed", [Get]("/oauth?Code=x").Item2)
         Assert.Contains("Login failed, please try logging in again.", [Get]("/oauth").Item2)
