@@ -26,7 +26,7 @@ Friend Class WebServer
     Private Sub _WriteImage(e As SimpleWebServerRequestArgs, img As Bitmap)
         Using m As New IO.MemoryStream
             img.Save(m, Drawing.Imaging.ImageFormat.Png)
-            _WriteImage(e, m.GetBuffer)
+            _WriteImage(e, m.ToArray)
         End Using
     End Sub
 
@@ -53,7 +53,7 @@ Friend Class WebServer
             img.Save(m)
             e.ResponseCode = "200 OK"
             e.ResponseContentType = "image/x-icon"
-            e.WriteByte(m.GetBuffer)
+            e.WriteByte(m.ToArray)
         End Using
     End Sub
 

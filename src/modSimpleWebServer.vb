@@ -193,12 +193,16 @@ Friend Class SimpleWebServer
                             Dim l As Integer = 0
                             If Integer.TryParse(headers.Item("content-length"), l) AndAlso l > 0 Then
                                 Dim c(4096) As Char
+                                ' Content-Length counts bytes, so the bytes of the characters read
+                                ' are counted, and Read takes what has arrived.
+                                Dim bytesRead As Integer = 0
                                 Do Until m_Exit
-                                    Dim n As Integer = Math.Min(c.Length, l - body.Length)
-                                    Dim d As Integer = sr.ReadBlock(c, 0, n)
+                                    Dim n As Integer = Math.Min(c.Length, l - bytesRead)
+                                    Dim d As Integer = sr.Read(c, 0, n)
                                     If d = 0 Then Exit Sub
                                     body.Append(c, 0, d)
-                                    If body.Length >= l Then
+                                    bytesRead += sr.CurrentEncoding.GetByteCount(c, 0, d)
+                                    If bytesRead >= l Then
                                         Exit Do
                                     End If
                                 Loop
@@ -207,7 +211,7 @@ Friend Class SimpleWebServer
                             Exit Do
                         ElseIf s.Contains(":") Then
                             Dim p As String = s.Substring(0, s.IndexOf(":"))
-                            Dim v As String = s.Substring(p.Length + 2)
+                            Dim v As String = s.Substring(p.Length + 1).Trim()
                             headers.Add(p, v)
                         End If
                     End If

@@ -25,8 +25,8 @@ Public Class vMixSession
     End Property
     ''' <summary>
     ''' The hash is the IDs joined one per line. If the old list is still the tail of the new one,
-    ''' sent IDs are kept: "B,C" then "A,B,C" keeps them. Anything else, or the first call, clears
-    ''' them and flags a full redraw.
+    ''' whole lines, sent IDs are kept: "B,C" then "A,B,C" keeps them. Anything else, or the first
+    ''' call, clears them and flags a full redraw.
     ''' </summary>
     Public Sub UpdateHash(sortedList As vMixDataRow())
         Dim b = New System.Text.StringBuilder()
@@ -34,7 +34,7 @@ Public Class vMixSession
             b.AppendLine(itm.ID)
         Next
         Dim hash As String = b.ToString
-        If Not hash.EndsWith(m_Hash) Or String.IsNullOrEmpty(m_Hash) Then
+        If Not (vbLf & hash).EndsWith(vbLf & m_Hash) Or String.IsNullOrEmpty(m_Hash) Then
             m_PreviousChanged = True
             m_DataIDs.Clear()
         Else

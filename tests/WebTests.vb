@@ -127,6 +127,14 @@ Public Class WebTests
     End Sub
 
     <Fact>
+    Public Sub PostWithABodyOfMultiByteCharactersIsAnswered()
+        Program.Load()
+        Using c As New WebClient With {.Encoding = Text.Encoding.UTF8}
+            Assert.Contains("Turn on Light Mode", c.UploadString("http://127.0.0.1:" & vMixMain.CurrentPort & "/", "name=été"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OAuthCallbackAnswersTheLoginPage()
         Assert.Contains("Login process completed", [Get]("/oauth?Code=x").Item2)
         Assert.Contains("Login failed, please try logging in again.", [Get]("/oauth").Item2)
