@@ -201,7 +201,7 @@ Friend Class WebServer
         ' The message is fixed text, so nothing from the request is echoed into the page.
         If String.IsNullOrEmpty(strCode) Then strMessage = "Login failed, please try logging in again."
         ' Called even when the code is missing, so the waiting login is told either way.
-        calneRelCloud.OAuthClientLoopback.LoopbackReceived(strCode)
+        calneRelCloud.OAuthClientLoopback.LoopbackReceived(strCode, qs("state"))
         e.WriteString("<html>")
         e.WriteString("<head>")
         e.WriteString("<title>vMix Login</title>")

@@ -43,12 +43,13 @@ Public Class OAuthClientLoopback
     End Property
 
     ''' <summary>
-    ''' Does nothing when no login is registered, for example after CancelLogin.
+    ''' Does nothing when no login is registered, for example after CancelLogin, or when the state
+    ''' is not the one that login sent.
     ''' </summary>
-    Public Shared Sub LoopbackReceived(ByVal code As String)
+    Public Shared Sub LoopbackReceived(ByVal code As String, ByVal state As String)
 
         Dim thisInstance As OAuthClientLoopback = m_Instance
-        If Not thisInstance Is Nothing Then
+        If Not thisInstance Is Nothing AndAlso thisInstance.m_State = state Then
             thisInstance.m_Code = code
             thisInstance.m_Completed.Set()
         End If
@@ -66,7 +67,8 @@ Public Class OAuthClientLoopback
         m_Code = ""
         m_ExitThread = False
 
-        BrowseURL(m_URL)
+        ' The state goes with the login, and the callback must bring it back.
+        BrowseURL(m_URL & If(m_URL.Contains("?"), "&", "?") & "state=" & HttpUtility.UrlEncode(m_State))
 
         m_Thread = New Thread(AddressOf CheckToken)
         m_Thread.IsBackground = True
@@ -111,7 +113,8 @@ Public Class OAuthClientLoopback
 
     Public Sub CancelLogin()
 
-        m_Instance = Nothing
+        ' Only this instance's registration is cleared, so a newer login keeps its own.
+        Interlocked.CompareExchange(m_Instance, Nothing, Me)
 
         If m_Thread Is Nothing Then Exit Sub
         m_ExitThread = True
@@ -137,6 +140,8 @@ Public Class OAuthClientLoopback
         If Not Me.disposedValue Then
             Try
                 CancelLogin()
+                ' CancelLogin leaves the wait handle open when no login was started.
+                If Not m_Completed Is Nothing Then m_Completed.Close()
             Catch ex As Exception
 
             End Try
