@@ -25,6 +25,7 @@ Public Class frmBlueskySettings
             lblSearch.Text = "Type in a Bluesky search query below. This can be one or more keywords or #tags etc"
         ElseIf cboFeedType.SelectedIndex = 1 Then
             lblSearch.Visible = True
+            txtSearch.Visible = False
             txtScreenName.Visible = True
             lblSearch.Text = "Type in the Bluesky Handle below. For example @username"
         Else

@@ -131,6 +131,10 @@ Public Class OnlineSourceTests
         Dim f As frmBlueskySettings = Program.Dialog(Of frmBlueskySettings)(Sub() d.ShowDialog())
         Program.OnUI(Sub()
                          f.cboFeedType.SelectedIndex = 0
+                         f.cboFeedType.SelectedIndex = 1
+                         Assert.False(f.txtSearch.Visible)
+                         Assert.True(f.txtScreenName.Visible)
+                         f.cboFeedType.SelectedIndex = 0
                          f.txtSearch.Text = tag
                          f.chkPhotosOnly.Checked = True
                          f.chkRemoveURLs.Checked = True
