@@ -75,9 +75,9 @@ Public Class CredentialsAPI
                 Dim credential As CREDENTIAL = CType(Marshal.PtrToStructure(credentialPtr, GetType(CREDENTIAL)), CREDENTIAL)
 
                 ' Returns Nothing when no credential exists or its blob is empty. The text is read
-                ' up to its first null character.
+                ' to the end of the blob, two bytes a character.
                 If (credential.CredentialBlobSize > 0) Then
-                    Return Marshal.PtrToStringUni(credential.CredentialBlob)
+                    Return Marshal.PtrToStringUni(credential.CredentialBlob, credential.CredentialBlobSize \ 2)
                 End If
 
             Finally
