@@ -66,7 +66,9 @@ Public Class TwitchChatClient
 
         Catch ex As Exception
             ' Every failure inside the Try, the timeout included, ends with this one message. A
-            ' token rejected by Validate throws before the Try and keeps its own message.
+            ' token rejected by Validate throws before the Try and keeps its own message. The
+            ' socket and the event are released first, since the caller gets no client to dispose.
+            Me.Dispose()
             Throw New TwitchException("Unable to connect to Twitch Chat, check the login and channel name and try again.")
         End Try
 

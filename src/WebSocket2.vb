@@ -15,10 +15,11 @@ Public Class WebSocket2
     Private m_ConnectTask As Task
     Private m_ReceiveTask As Task(Of WebSocketReceiveResult)
     ''' <summary>
-    ''' The array holds 65536 bytes, and each receive fills it from the start, so a message longer
-    ''' than that is delivered across several TextReceived calls.
+    ''' The array holds 65536 bytes, and each receive fills it from the start. The pieces of a
+    ''' message are gathered in m_Message until its end, then decoded and delivered whole.
     ''' </summary>
     Private m_ReceiveBuffer As New ArraySegment(Of Byte)(New Byte(65535) {})
+    Private m_Message As New IO.MemoryStream
     Private disposedValue As Boolean
 
     Public Event TextReceived(ByVal sender As Object, ByVal e As WebSocketEventArgs)
@@ -80,8 +81,10 @@ Public Class WebSocket2
     Private Sub ProcessReceive()
 
         Try
-            ' Events are raised here on a thread-pool thread while m_Lock is held, so Windows
-            ' Forms handlers must marshal to the UI thread.
+            ' Events are raised here on a thread-pool thread, so Windows Forms handlers must
+            ' marshal to the UI thread. TextReceived is raised after m_Lock is released, so a
+            ' handler that waits for the UI thread cannot hold up Dispose.
+            Dim msg As String = Nothing
             SyncLock m_Lock
                 If m_Exiting Then
                     Return
@@ -92,16 +95,20 @@ Public Class WebSocket2
                     If rs.MessageType = WebSocketMessageType.Text Then
                         Dim recdBytes As Byte() = m_ReceiveBuffer.Array
                         ' Only rs.Count bytes are valid; the rest of the array keeps old data.
-                        Dim msg As String = System.Text.Encoding.UTF8.GetString(recdBytes, 0, rs.Count)
-                        OnTextReceived(msg)
+                        m_Message.Write(recdBytes, 0, rs.Count)
+                        If rs.EndOfMessage Then
+                            msg = System.Text.Encoding.UTF8.GetString(m_Message.ToArray())
+                            m_Message.SetLength(0)
+                        End If
                     End If
                 Else
                     OnSocketClosed()
                 End If
-
-                ' Go back for more
-                BeginReceive()
             End SyncLock
+            If msg IsNot Nothing Then OnTextReceived(msg)
+
+            ' Go back for more
+            BeginReceive()
         Catch ex As Exception
             ' A faulted receive lands here, and the loop ends because BeginReceive is not reached.
             OnSocketClosed()
