@@ -41,6 +41,7 @@ Public Class FacebookDataSource
     Private m_StreamingCommentsReceived As Integer = 0
     Const MAX_STREAMING_THREAD_RETRY = 4
     Private m_StreamingDisabled As Boolean = False
+    Private m_AddCommentLock As New Object
     Private Sub _StreamingThread()
 
         ' The lock is held for the whole life of the stream, and Update only polls when it can
@@ -202,6 +203,7 @@ Public Class FacebookDataSource
             End If
 
         End If
+        d.Dispose()
     End Sub
 
     Public Overrides Sub Connect()
@@ -400,15 +402,17 @@ Public Class FacebookDataSource
     End Sub
 
     Private Sub _AddComment(c As FacebookComment)
-        ' Polled and streamed comments overlap. The check by comment ID keeps each one to a single
-        ' row.
-        If Not Exists(c.ID) Then
-            ' With PhotosOnly set, comments without an attachment image are dropped.
-            If Not Me.m_PhotosOnly OrElse Not String.IsNullOrEmpty(c.Photo) Then
-                Dim dr As New FacebookDataRow(Me, c)
-                Insert(0, dr)
+        ' Polled and streamed comments overlap, and the two threads can add at once. The check by
+        ' comment ID, under one lock with the insert, keeps each one to a single row.
+        SyncLock m_AddCommentLock
+            If Not Exists(c.ID) Then
+                ' With PhotosOnly set, comments without an attachment image are dropped.
+                If Not Me.m_PhotosOnly OrElse Not String.IsNullOrEmpty(c.Photo) Then
+                    Dim dr As New FacebookDataRow(Me, c)
+                    Insert(0, dr)
+                End If
             End If
-        End If
+        End SyncLock
     End Sub
 
     Public Function GetPageToken() As String
