@@ -59,12 +59,13 @@ Public Class InstagramDataSource : Inherits vMixDataSource
 
             Dim ep As New Uri("https://api.instagram.com/v1/" & path & queryString)
 
-            Dim c As New Net.WebClient
-            ' The JSON reply is converted to XML, and ParseJSONError checks it before it is
-            ' returned.
-            Dim xmlResponse As XmlDocument = JSON.ConvertToXML(c.DownloadString(ep))
-            ParseJSONError(xmlResponse)
-            Return xmlResponse
+            Using c As New Net.WebClient
+                ' The JSON reply is converted to XML, and ParseJSONError checks it before it is
+                ' returned.
+                Dim xmlResponse As XmlDocument = JSON.ConvertToXML(c.DownloadString(ep))
+                ParseJSONError(xmlResponse)
+                Return xmlResponse
+            End Using
 
         Catch ex As Net.WebException
             ' The WebException goes to ParseWebException first and is then rethrown.

@@ -6,12 +6,13 @@ Public Class frmInstagramSettings
     ''' A cancelled login keeps the earlier token; panel state is refreshed either way.
     ''' </summary>
     Private Sub cmdLogin_Click(sender As Object, e As EventArgs) Handles cmdLogin.Click
-        Dim frm As New frmInstagramLogin()
-        BrowserHelper.DisableCookies()
-        If (frm.ShowDialog() = DialogResult.OK) Then
-            Provider.Token = frm.AccessToken
+        Using frm As New frmInstagramLogin()
+            BrowserHelper.DisableCookies()
+            If (frm.ShowDialog() = DialogResult.OK) Then
+                Provider.Token = frm.AccessToken
 
-        End If
+            End If
+        End Using
         _SetEnabled()
     End Sub
 
