@@ -283,7 +283,8 @@ Public Class IRCDataSource
                 ' fails and the thread can exit. It is aborted after 5 s.
                 m_ExitThread = True
                 m_Connection.Close()
-                If Not m_ReceiveThread.Join(5000) Then
+                ' No thread was started when the connect failed before it.
+                If m_ReceiveThread IsNot Nothing AndAlso Not m_ReceiveThread.Join(5000) Then
                     m_ReceiveThread.Abort()
                 End If
                 ' Fields are reset so that Connect can run again on this instance.
