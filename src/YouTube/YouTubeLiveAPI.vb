@@ -205,15 +205,19 @@ Public Class YouTubeLiveAPI
 
             Return strRet
         Catch ex As Net.WebException
+            ' No response arrives on a connection failure or timeout; that error and one with an
+            ' empty body are rethrown as they are.
             Dim response As Net.HttpWebResponse = CType(ex.Response, Net.HttpWebResponse)
-            Using sr As New IO.StreamReader(response.GetResponseStream)
-                Dim s As String = sr.ReadToEnd
-                If Not String.IsNullOrEmpty(s) Then
-                    Throw New YouTubeJSONException(s)
-                End If
-            End Using
+            If response IsNot Nothing Then
+                Using sr As New IO.StreamReader(response.GetResponseStream)
+                    Dim s As String = sr.ReadToEnd
+                    If Not String.IsNullOrEmpty(s) Then
+                        Throw New YouTubeJSONException(s)
+                    End If
+                End Using
+            End If
+            Throw
         End Try
-        ' A WebException with an empty body ends up here and yields an empty result.
         Return ""
     End Function
 
