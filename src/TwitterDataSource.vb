@@ -170,48 +170,50 @@ Public Class TwitterDataSource
                 End If
             End If
 
-            If frmTwitterSettings.chkRetweets.Checked <> m_Retweet Then
+            ' Compared with the stored values, since the fields hold their defaults until Connect.
+            If frmTwitterSettings.chkRetweets.Checked <> (_GetSetting("Retweet", 0) = 1) Then
                 m_Retweet = frmTwitterSettings.chkRetweets.Checked
                 _WriteBoolean("Retweet", m_Retweet)
                 _RequireReset = True
             End If
 
-            If frmTwitterSettings.chkPhotosOnly.Checked <> m_PhotosOnly Then
+            If frmTwitterSettings.chkPhotosOnly.Checked <> (_GetSetting("PhotosOnly", 0) = 1) Then
                 m_PhotosOnly = frmTwitterSettings.chkPhotosOnly.Checked
                 _WriteBoolean("PhotosOnly", m_PhotosOnly)
                 _RequireReset = True
             End If
 
 
-            If frmTwitterSettings.txtSearch.Text <> m_Search Then
+            If frmTwitterSettings.txtSearch.Text <> _GetSetting("Search", "examplechannel") Then
                 m_Search = frmTwitterSettings.txtSearch.Text
                 _SetSetting("Search", m_Search)
                 _RequireReset = True
             End If
-            If frmTwitterSettings.txtScreenName.Text <> m_ScreenName Then
+            If frmTwitterSettings.txtScreenName.Text <> _GetSetting("ScreenName", "@examplechannel") Then
                 m_ScreenName = frmTwitterSettings.txtScreenName.Text
                 _SetSetting("ScreenName", m_ScreenName)
                 _RequireReset = True
             End If
             ' The combo items were added in the enum's own order, so the selected index equals the
             ' enum value.
-            If frmTwitterSettings.cboFeedType.SelectedIndex <> m_Type Then
+            If frmTwitterSettings.cboFeedType.SelectedIndex <> _Type Then
                 m_Type = frmTwitterSettings.cboFeedType.SelectedIndex
                 _SetSetting("Type", m_Type)
                 _RequireReset = True
             End If
-            If frmTwitterSettings.chkOriginal.Checked <> m_Original Then
+            If frmTwitterSettings.chkOriginal.Checked <> (_GetSetting("Original", 0) = 1) Then
                 m_Original = frmTwitterSettings.chkOriginal.Checked
                 _WriteBoolean("Original", m_Original)
+                _RequireReset = True
             End If
 
-            If frmTwitterSettings.rBlue.Checked <> m_LogoBlue Then
+            If frmTwitterSettings.rBlue.Checked <> (_GetSetting("LogoBlue", 0) = 1) Then
                 m_LogoBlue = frmTwitterSettings.rBlue.Checked
                 _WriteBoolean("LogoBlue", m_LogoBlue)
                 _RequireReset = True
             End If
 
-            If frmTwitterSettings.chkRemoveURLs.Checked <> m_RemoveURLs Then
+            If frmTwitterSettings.chkRemoveURLs.Checked <> (_GetSetting("RemoveURLs", 1) = 1) Then
                 m_RemoveURLs = frmTwitterSettings.chkRemoveURLs.Checked
                 _WriteBoolean("RemoveURLs", m_RemoveURLs)
                 _RequireReset = True
