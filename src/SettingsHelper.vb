@@ -27,7 +27,6 @@ Public Class SettingsHelper
             End If
             n.InnerText = value
             xmlSource = doc.OuterXml
-            My.Settings.Save()
         End SyncLock
     End Sub
 

@@ -170,7 +170,7 @@ Public Class vMixDataSource
 
     Protected Sub _SetSetting(settingName As String, value As String)
         SettingsHelper.SetSetting(My.Settings.DataSourcesXML, Name, settingName, value)
-        ' Saved again here, because the new XML reaches the setting only once SetSetting returns.
+        ' Saved here, because the new XML reaches the setting only once SetSetting returns.
         My.Settings.Save()
     End Sub
 

@@ -85,7 +85,7 @@ Public Class vMixMain
             Dim itemName As String = FormatItemName(textName)
             SettingsHelper.SetSetting(My.Settings.MappingsXML, "Main", "Mapping." + itemName, value.DataName)
             SettingsHelper.SetSetting(My.Settings.MappingsXML, "Main", "MappingFormat." + itemName, value.Format)
-            ' Saved again here, because the new XML reaches the setting only once SetSetting returns.
+            ' Saved here, because the new XML reaches the setting only once SetSetting returns.
             My.Settings.Save()
 
         End Set
