@@ -257,25 +257,25 @@ Public Class FacebookDataSource
                 ' sees a half-built list.
                 m_PageTokens.Clear()
                 ' At most 250 pages are read, and no further pages are requested.
-                x = _GetData("" & API_VERSION & "/me/accounts", "limit=250", m_Token)
+                x = _GetData(API_VERSION & "/me/accounts", "limit=250", m_Token)
                 Dim nl = x.SelectNodes("root/data/item")
                 For Each n As XmlNode In nl
-                    Dim ptn = n.SelectSingleNode("access_token")
-                    Dim idn = n.SelectSingleNode("id")
-                    Dim nathan = n.SelectSingleNode("name")
+                    Dim tokenNode = n.SelectSingleNode("access_token")
+                    Dim idNode = n.SelectSingleNode("id")
+                    Dim nameNode = n.SelectSingleNode("name")
 
                     ' Entries missing a token, ID or name are skipped, so every stored entry has
                     ' all three.
-                    If ptn IsNot Nothing And idn IsNot Nothing And nathan IsNot Nothing Then
+                    If tokenNode IsNot Nothing And idNode IsNot Nothing And nameNode IsNot Nothing Then
 
-                        If Not String.IsNullOrEmpty(ptn.InnerText) And Not String.IsNullOrEmpty(idn.InnerText) And Not String.IsNullOrEmpty(nathan.InnerText) Then
+                        If Not String.IsNullOrEmpty(tokenNode.InnerText) And Not String.IsNullOrEmpty(idNode.InnerText) And Not String.IsNullOrEmpty(nameNode.InnerText) Then
                             Dim pe As New FacebookPageEntry
-                            pe.ID = idn.InnerText
-                            pe.Token = ptn.InnerText
-                            pe.Name = nathan.InnerText
+                            pe.ID = idNode.InnerText
+                            pe.Token = tokenNode.InnerText
+                            pe.Name = nameNode.InnerText
                             ' Add throws on a repeated page ID. That exception is then reported as
                             ' a login failure.
-                            m_PageTokens.Add(idn.InnerText, pe)
+                            m_PageTokens.Add(idNode.InnerText, pe)
                         End If
                     End If
                 Next
@@ -290,7 +290,7 @@ Public Class FacebookDataSource
     Private Function GetObjectFromID(id As String, token As String) As String
         Dim x As XmlNode
         Try
-            x = _GetData("" & API_VERSION & "/" & id, "fields=from", token)
+            x = _GetData(API_VERSION & "/" & id, "fields=from", token)
             Dim nl = x.SelectSingleNode("root/from/id")
             If nl IsNot Nothing Then
                 Return nl.InnerText
@@ -338,7 +338,7 @@ Public Class FacebookDataSource
         End If
         Dim x As XmlDocument = Nothing
         Try
-            x = _GetData("" & API_VERSION & "/" & ObjID & "/comments", "filter=stream&limit=800&fields=attachment,id,from,message,created_time&order=reverse_chronological", Me.GetPageToken(m_ObjectPageID))
+            x = _GetData(API_VERSION & "/" & ObjID & "/comments", "filter=stream&limit=800&fields=attachment,id,from,message,created_time&order=reverse_chronological", Me.GetPageToken(m_ObjectPageID))
             ' Any successful request clears the flag, whichever ID it used.
             m_StreamingDisabled = False
         Catch ex As Exception
@@ -347,7 +347,7 @@ Public Class FacebookDataSource
             ' set is passed to the caller.
             If Not m_StreamingDisabled Then
                 ObjID = m_ObjectID
-                x = _GetData("" & API_VERSION & "/" & ObjID & "/comments", "filter=stream&limit=800&fields=attachment,id,from,message,created_time&order=reverse_chronological", Me.GetPageToken(m_ObjectPageID))
+                x = _GetData(API_VERSION & "/" & ObjID & "/comments", "filter=stream&limit=800&fields=attachment,id,from,message,created_time&order=reverse_chronological", Me.GetPageToken(m_ObjectPageID))
                 m_StreamingDisabled = True
             Else
                 Throw ex
@@ -438,14 +438,13 @@ Public Class FacebookDataSource
         Return r
     End Function
 
-    Private Function _GetData(path As String, queryString As String, token As String) As xmlDocument
+    Private Function _GetData(path As String, queryString As String, token As String) As XmlDocument
         Try
-            Dim accessToken = token
             Dim qs As String
             If String.IsNullOrEmpty(queryString) Then
-                qs = "?access_token=" & accessToken
+                qs = "?access_token=" & token
             Else
-                qs = "?access_token=" & accessToken & "&" & queryString
+                qs = "?access_token=" & token & "&" & queryString
             End If
 
             Dim uri As New Uri("https://graph.facebook.com/" & path & qs)
@@ -496,7 +495,7 @@ Public Class FacebookDataSource
         cbo.DisplayMember = "DisplayName"
         Dim l As New List(Of FacebookPost)
         Dim xd As XmlDocument = Nothing
-        xd = _GetData("" & API_VERSION & "/" & id & "/posts", "fields=id,message,created_time", t)
+        xd = _GetData(API_VERSION & "/" & id & "/posts", "fields=id,message,created_time", t)
         For Each i As XmlNode In xd.SelectNodes("root/data/item")
             Dim p As New FacebookPost(i, pe)
             ' Posts whose message starts with a line break have an empty DisplayName and are left
@@ -607,7 +606,7 @@ Public Class FacebookComment
         n = x.SelectSingleNode("attachment/media/image/src")
 
         If n IsNot Nothing Then
-            m_Photo = n.Innertext
+            m_Photo = n.InnerText
         End If
 
     End Sub
