@@ -47,13 +47,13 @@ Friend Class DPIHelper
             Dim sz As Size = b.Image.Size
             ' Only images 15 or 16 pixels wide are rescaled. Other sizes are left as they are.
             If sz.Width = 16 Or sz.Width = 15 Then
-                Dim i3 As Image = b.Image
-                Dim sz3 As Size = ScaleSize(sz)
-                Dim n As New Bitmap(sz3.Width, sz3.Height)
+                Dim img As Image = b.Image
+                Dim scaledSize As Size = ScaleSize(sz)
+                Dim n As New Bitmap(scaledSize.Width, scaledSize.Height)
                 Using g As Graphics = Graphics.FromImage(n)
                     g.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighQuality
 
-                    g.DrawImage(i3, New Rectangle(0, 0, sz3.Width, sz3.Height))
+                    g.DrawImage(img, New Rectangle(0, 0, scaledSize.Width, scaledSize.Height))
                 End Using
                 b.Image = n
             End If
@@ -67,13 +67,13 @@ Friend Class DPIHelper
             Dim sz As Size = p.Image.Size
             ' Unlike the button overload, this one requires exactly 16x16.
             If sz = New Size(16, 16) Then
-                Dim i3 As Image = p.Image
-                Dim sz3 As Size = ScaleSize(sz)
-                Dim n As New Bitmap(sz3.Width, sz3.Height)
+                Dim img As Image = p.Image
+                Dim scaledSize As Size = ScaleSize(sz)
+                Dim n As New Bitmap(scaledSize.Width, scaledSize.Height)
                 Using g As Graphics = Graphics.FromImage(n)
                     g.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighQuality
 
-                    g.DrawImage(i3, New Rectangle(0, 0, sz3.Width, sz3.Height))
+                    g.DrawImage(img, New Rectangle(0, 0, scaledSize.Width, scaledSize.Height))
                 End Using
                 p.Image = n
             End If
@@ -88,12 +88,12 @@ Friend Class DPIHelper
         ' Returns the same instance when no scaling is needed, and a new bitmap otherwise.
         If m_DPI.Width <= 1 Then Return img
 
-        Dim sz3 As Size = ScaleSize(img.Size)
-        Dim b As New Bitmap(sz3.Width, sz3.Height)
+        Dim scaledSize As Size = ScaleSize(img.Size)
+        Dim b As New Bitmap(scaledSize.Width, scaledSize.Height)
         Using g As Graphics = Graphics.FromImage(b)
             g.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighQuality
 
-            g.DrawImage(img, New Rectangle(0, 0, sz3.Width, sz3.Height))
+            g.DrawImage(img, New Rectangle(0, 0, scaledSize.Width, scaledSize.Height))
         End Using
         Return b
     End Function

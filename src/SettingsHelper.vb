@@ -62,16 +62,16 @@ Public Class SettingsHelper
                 My.Settings.Save()
             End If
         Catch ex As Configuration.ConfigurationErrorsException
-            Dim m_config_filename As String = ex.Filename
-            If String.IsNullOrEmpty(m_config_filename) Then
+            Dim configFileName As String = ex.Filename
+            If String.IsNullOrEmpty(configFileName) Then
                 ' https://stackoverflow.com/questions/3094913/c-sharp-2-0-configurationerrorsexception-filename-property-returns-empty-strin
                 Dim ex2 As Configuration.ConfigurationErrorsException = TryCast(ex.InnerException, Configuration.ConfigurationErrorsException)
                 If ex2 IsNot Nothing Then
-                    m_config_filename = ex2.Filename
+                    configFileName = ex2.Filename
                 End If
             End If
-            If IO.File.Exists(m_config_filename) Then
-                IO.File.Delete(m_config_filename)
+            If IO.File.Exists(configFileName) Then
+                IO.File.Delete(configFileName)
             End If
             vMixMain.WriteLog(LogType.Debug, "Corrupt configuration has been repaired", "SettingsXML")
         End Try
