@@ -287,7 +287,7 @@ Public Class frmmain
 
     Private Sub ConfigureSSL()
         Try
-            System.Net.ServicePointManager.SecurityProtocol = CType(16320, System.Net.SecurityProtocolType)
+            System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls Or System.Net.SecurityProtocolType.Tls11 Or System.Net.SecurityProtocolType.Tls12 Or System.Net.SecurityProtocolType.Tls13
 
         Catch e1 As Exception
 
@@ -415,7 +415,7 @@ Public Class frmmain
 
 #Region "DataSources"
 
-    Private Sub _FillMappings1()
+    Private Sub _FillMappings()
         For Each ctrl As Control In frmEditMappings.pMappings.Controls
 
             If TypeOf ctrl Is Panel Then
