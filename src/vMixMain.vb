@@ -282,8 +282,8 @@ Public Class vMixMain
                 imgNames = SelectedTitle.GetImageNames()
             End SyncLock
 
-            For Each txtName As String In imgNames
-                Dim m As vMixDataMapping = GetDataMapping(txtName, True)
+            For Each imgName As String In imgNames
+                Dim m As vMixDataMapping = GetDataMapping(imgName, True)
                 If m IsNot Nothing Then
                     For Each itmName As String In itms
                         ' A Blank mapping matches on the first item name. Exit For limits each
@@ -340,7 +340,7 @@ Public Class vMixMain
                                     pth = blank
                                 End Try
                             End If
-                            lstPictures.Add({txtName, pth})
+                            lstPictures.Add({imgName, pth})
                             Exit For
                         End If
                     Next
@@ -443,7 +443,7 @@ Public Class vMixMain
     ''' Null or empty input is returned unchanged. Otherwise only letters, digits and dots are kept,
     ''' the same filter used for image URLs.
     ''' </summary>
-    Private Shared Function CleanURL(url As String) As Object
+    Private Shared Function CleanURL(url As String) As String
         If Not String.IsNullOrEmpty(url) Then
             'Keep only letters, digits and dots
             Dim sz As New System.Text.StringBuilder
