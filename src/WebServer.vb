@@ -128,9 +128,9 @@ Friend Class WebServer
                 ' source image lookup. A lookup that returns Nothing gives a 404.
                 Case Else
                     If u.EndsWith(".jpg") Then
-                        Dim jpgar = vMixMain.GetJpegFromURL(u)
-                        If jpgar IsNot Nothing Then
-                            _WriteJPG(e, jpgar)
+                        Dim jpeg = vMixMain.GetJpegFromURL(u)
+                        If jpeg IsNot Nothing Then
+                            _WriteJPG(e, jpeg)
                         Else
                             _404(e)
                         End If
@@ -286,7 +286,7 @@ Friend Class WebServer
 
                 Dim queueOnly As Boolean = False
                 ' Compared case-insensitively, so "True" also counts.
-                If Not String.IsNullOrEmpty(qs("queue")) AndAlso CStr(qs("queue")).ToLower = "true" Then queueOnly = True
+                If Not String.IsNullOrEmpty(qs("queue")) AndAlso qs("queue").ToLower = "true" Then queueOnly = True
 
                 Dim newdata = vMixMain.GetAllDataFiltered(strFilter, queueOnly)
                 ' Must come before the loop, because it may clear the sent IDs that Contains

@@ -44,8 +44,7 @@ Public Class vMixAPI
 
         ' The path starts with "/", so it replaces any path already in m_URL and keeps only the
         ' scheme, host and port.
-        Dim result As String = m_Client.DownloadString(New Uri(m_URL, BASE_PATH))
-        Return result
+        Return m_Client.DownloadString(New Uri(m_URL, BASE_PATH))
 
     End Function
 

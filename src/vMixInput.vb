@@ -61,8 +61,8 @@ Public Class vMixInput
     Public Function GetImageNames() As String()
 
         Dim result As New List(Of String)
-        For Each textNode As XmlNode In m_Node.SelectNodes("image")
-            Dim name As XmlNode = textNode.Attributes.GetNamedItem("name")
+        For Each imageNode As XmlNode In m_Node.SelectNodes("image")
+            Dim name As XmlNode = imageNode.Attributes.GetNamedItem("name")
             If name IsNot Nothing AndAlso name.InnerText <> "Object" Then
                 result.Add(name.InnerText)
             End If
