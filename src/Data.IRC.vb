@@ -16,7 +16,7 @@ Public Class IRCDataSource
     Private Const PING As String = "PING"
     Private Const PONG As String = "PONG"
     Private Const PRIVMSG As String = "PRIVMSG"
-    Private Const CMD376 As String = "376"
+    Private Const RPL_ENDOFMOTD As String = "376"
     Private Const JOIN As String = "JOIN"
 #End Region
 
@@ -153,7 +153,7 @@ Public Class IRCDataSource
                                 _Send(PONG & " " & elements(elements.Length - 1))
                                 If Not m_Joined Then _Join()
 
-                            ElseIf command = CMD376 Then
+                            ElseIf command = RPL_ENDOFMOTD Then
                                 If Not m_Joined Then _Join()
 
                             ElseIf command = JOIN Then
@@ -267,7 +267,6 @@ Public Class IRCDataSource
     End Function
 
     Private Function _GetElements(ByVal message As String) As String()
-        Dim pieces As New List(Of String)
         ' The ":prefix " part is removed, so elements(0) is the command and the rest are its
         ' space-separated parameters.
         If message.StartsWith(":") Then message = message.Substring(message.IndexOf(" ") + 1)

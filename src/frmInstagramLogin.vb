@@ -2,7 +2,7 @@ Public Class frmInstagramLogin
 
     Public AccessToken As String = ""
 
-    Private Sub frmFacebookLogin_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmInstagramLogin_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Dim orig As String = "http%3A%2F%2Fwww.studio-redirect.example%2F"
         ' response_type=token makes the service return the token in the redirect URL.
         Dim url As String = "https://api.instagram.com/oauth/authorize/?client_id=YOUR_INSTAGRAM_CLIENT_ID&scope=public_content&response_type=token&redirect_uri=" & orig
@@ -16,11 +16,11 @@ Public Class frmInstagramLogin
 
     Private Sub w_Navigated(sender As System.Object, e As System.Windows.Forms.WebBrowserNavigatedEventArgs) Handles w.Navigated
         Dim t As String = e.Url.ToString()
-        Dim token1 As String = "access_token="
-        If t.Contains(token1) Then
+        Dim param_access_token As String = "access_token="
+        If t.Contains(param_access_token) Then
             ' Everything after "access_token=" becomes the token. For example,
             ' "…/#access_token=abc" gives "abc".
-            t = t.Substring(t.IndexOf(token1) + token1.Length)
+            t = t.Substring(t.IndexOf(param_access_token) + param_access_token.Length)
             AccessToken = t
             ' Setting DialogResult ends a modal ShowDialog with OK. AccessToken stays readable
             ' afterwards.

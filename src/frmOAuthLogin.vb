@@ -43,7 +43,7 @@ Public Class frmOAuthLogin
     Public Sub DisableCookies()
 
         Const INTERNET_OPTION_SUPPRESS_BEHAVIOR As Integer = 81
-        Dim INTERNET_SUPPRESS_COOKIE_PERSIST As Integer = 3
+        Const INTERNET_SUPPRESS_COOKIE_PERSIST As Integer = 3
         Dim optionPtr As IntPtr = Marshal.AllocCoTaskMem(4)
         Try
             Marshal.WriteInt32(optionPtr, INTERNET_SUPPRESS_COOKIE_PERSIST)
