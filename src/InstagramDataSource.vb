@@ -1,6 +1,5 @@
 Imports System.Xml
 Imports System.Web
-Imports vMixTools
 
 ''' <summary>
 ''' Pulls recent images by hashtag or by user. The token, tag, user name, user ID and feed type
@@ -156,9 +155,9 @@ Public Class InstagramDataSource : Inherits vMixDataSource
 
             ' Any change to tag, user name or feed type saves all three and re-resolves the user
             ' ID. The rows are then cleared, so items from the old feed are dropped.
-            If CBool(m_TagName <> f.txtTagName.Text) Or CBool(m_UserName <> f.txtUserName.Text) Or (f.cboFeedType.SelectedIndex <> m_SearchType) Then
+            If m_TagName <> f.txtTagName.Text Or m_UserName <> f.txtUserName.Text Or (f.cboFeedType.SelectedIndex <> m_SearchType) Then
                 _SetSetting("SearchType", f.cboFeedType.SelectedIndex)
-                m_SearchType = CInt(f.cboFeedType.SelectedIndex)
+                m_SearchType = f.cboFeedType.SelectedIndex
 
                 _SetSetting("TagName", f.txtTagName.Text)
                 m_TagName = f.txtTagName.Text
