@@ -28,9 +28,8 @@ Namespace YouTube
         ''' </summary>
         Public Shared Function Escape(value As String) As String
             Dim j As New System.Text.StringBuilder
-            Dim cArray As String = value
             Dim c As Char
-            For Each c In cArray
+            For Each c In value
                 Select Case c
                     Case """"c, "/"c, "\"c
                         j.Append("\" & c)

@@ -23,7 +23,7 @@ Namespace YouTube
         Inherits Exception
 
         Private Const JSON_Error = "error_description"
-        Private Const JSON_Error2 = """error"""
+        Private Const JSON_ErrorKey = """error"""
         Private Const JSON_Message = "message"
 
         Private m_Message As String
@@ -39,7 +39,7 @@ Namespace YouTube
                     m_Message = s
                 Else
                     'look for error{"code" or "message"...}
-                    If response.Contains(JSON_Error2) Then
+                    If response.Contains(JSON_ErrorKey) Then
                         s = JSONHelper.GetParameterValue(response, JSON_Message)
                         If Not String.IsNullOrEmpty(s) Then
                             m_Message = s
@@ -56,8 +56,8 @@ Namespace YouTube
             End Get
         End Property
 
-        Public Function IsError(response As String) As Object
-            If response.Contains(JSON_Error) Or response.Contains(JSON_Error2) Then
+        Public Function IsError(response As String) As Boolean
+            If response.Contains(JSON_Error) Or response.Contains(JSON_ErrorKey) Then
                 Return True
             End If
             Return False
@@ -113,8 +113,8 @@ Namespace YouTube
                 ' timeout, so those cases reach the rethrow.
                 Dim wr As HttpWebResponse = DirectCast(ex.Response, HttpWebResponse)
                 If wr IsNot Nothing Then
-                    Using sr1 As New StreamReader(wr.GetResponseStream)
-                        Dim response As String = sr1.ReadToEnd()
+                    Using sr As New StreamReader(wr.GetResponseStream)
+                        Dim response As String = sr.ReadToEnd()
                         If Not String.IsNullOrEmpty(response) Then
                             Throw New YouTubeJSONException(response)
                         End If
@@ -142,8 +142,8 @@ Namespace YouTube
             Catch ex As WebException
                 Dim wr As HttpWebResponse = DirectCast(ex.Response, HttpWebResponse)
                 If wr IsNot Nothing Then
-                    Using sr1 As New StreamReader(wr.GetResponseStream)
-                        Dim response As String = sr1.ReadToEnd()
+                    Using sr As New StreamReader(wr.GetResponseStream)
+                        Dim response As String = sr.ReadToEnd()
                         If Not String.IsNullOrEmpty(response) Then
                             Throw New YouTubeJSONException(response)
                         End If
@@ -372,7 +372,7 @@ Namespace YouTube
             If n Is Nothing Then Throw New YouTubeException("Could not find lifeCycleStatus")
             For Each s As YTLifeCycleStatus In [Enum].GetValues(GetType(YTLifeCycleStatus))
                 If s.ToString = n.InnerText Then
-                    result.LiveCycleStatus = s
+                    result.LifeCycleStatus = s
                 End If
             Next
 
@@ -398,8 +398,7 @@ Namespace YouTube
 
             n = x.SelectSingleNode("id")
             If n Is Nothing Then Throw New YouTubeException("Could not find streamId")
-            Dim streamId = n.InnerText
-            result.StreamId = streamId
+            result.StreamId = n.InnerText
 
             Return result
         End Function

@@ -12,7 +12,7 @@ Namespace YouTube
         Public StartTime As Date
         Public PrivacyStatus As YTPrivacyStatus
         Public BoundStreamId As String
-        Public LiveCycleStatus As YTLifeCycleStatus
+        Public LifeCycleStatus As YTLifeCycleStatus
         Public LiveChatId As String
 
         Public Overrides Function ToString() As String
